@@ -19,8 +19,8 @@ Partial Class frmMT0402_設定
     'コード エディタを使って変更しないでください。
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.CntFP = New cntFkeyPanel86.cntFkeyPanel86()
-        Me.CntHP = New cntHaedPanel86.cntHeadPanel86()
+        Me.CntFP = New cntFkeyPanel.cntFkeyPanel()
+        Me.CntHP = New cntHaedPanel.cntHeadPanel()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.Label3 = New System.Windows.Forms.Label()
         Me.Label5 = New System.Windows.Forms.Label()
@@ -784,8 +784,8 @@ Partial Class frmMT0402_設定
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents CntFP As cntFkeyPanel86.cntFkeyPanel86
-    Friend WithEvents CntHP As cntHaedPanel86.cntHeadPanel86
+    Friend WithEvents CntFP As cntFkeyPanel.cntFkeyPanel
+    Friend WithEvents CntHP As cntHaedPanel.cntHeadPanel
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents Label5 As System.Windows.Forms.Label

@@ -1,0 +1,135 @@
+'==========================================================================================
+'   Test helpers: the test database and settings, the form started as the program starts it,
+'   key presses, and answers to the modal dialogs and message boxes it opens.
+'==========================================================================================
+Public Module modTestHelper
+    Public Const C_TEST_DB As String = "localhost:5432/mt0402_test"
+    ''' <summary>Texts of the message boxes answered since the last subReset.</summary>
+    Public gstrMessages As New List(Of String)
+    Private mqueAnswers As New Queue(Of Action(Of Form))
+    Private WithEvents mtmrDialog As New Timer With {.Interval = 50}
+    Private mstrLayoutXml As String
+
+    Public ReadOnly Property gstrBinPath As String
+        Get
+            Return IO.Path.GetDirectoryName(GetType(frmMT0402).Assembly.Location)
+        End Get
+    End Property
+
+    '------------------------------------------------------------------
+    ' Empty slips, numbering from 1, the shipped layout and these common settings.
+    '------------------------------------------------------------------
+    Public Sub subReset(Optional ByVal objSet As Action(Of clsCommDB.mclsXml初期設定) = Nothing)
+        Dim strLayout As String = IO.Path.Combine(gstrBinPath, "INI", "MT0402_振替入力.xml")
+        If mstrLayoutXml Is Nothing Then mstrLayoutXml = IO.File.ReadAllText(strLayout)
+        IO.File.WriteAllText(strLayout, mstrLayoutXml)
+
+        Dim objCommDB As New clsCommDB.mclsCommDB
+        With objCommDB.Xml初期設定
+            .Xml会社 = "1" : .Xml会社名 = "株式会社サンプル商事" : .Xml店舗 = "1" : .Xml処理店舗 = "99999"
+            .Xml端末 = "1" : .Xml端末Level = "5" : .Xml担当者 = "1" : .Xml担当Level = "1"
+            .Xml伝票変更Pass = "0" : .Xml伝票削除Pass = "0" : .Xml下代表示 = "1" : .XmlSuperPassWord = "9999"
+            .Xml実行chk = "0" : .Xml端数処理 = "0" : .XmlSYS_TYPE = "0"
+            .XmlDataSource = C_TEST_DB : .XmlUserID = "mt0402" : .XmlPassWord = "mt0402"
+        End With
+        If objSet IsNot Nothing Then objSet(objCommDB.Xml初期設定)
+        objCommDB.psb共通終了()
+        fncExec("DELETE FROM IDOTZ")
+        fncExec("UPDATE IDOTZ_SEQ SET NEXTNO = 1")
+        gobjCommDB = Nothing
+        gstrMessages.Clear()
+        mqueAnswers.Clear()
+        mtmrDialog.Start()
+    End Sub
+
+    '------------------------------------------------------------------
+    ' Test database
+    '------------------------------------------------------------------
+    Private Function fncConnection() As Oracle.DataAccess.Client.OracleConnection
+        Dim cnn As New Oracle.DataAccess.Client.OracleConnection("Data Source=" & C_TEST_DB & ";User Id=mt0402;Password=mt0402")
+        cnn.Open()
+        Return cnn
+    End Function
+    Public Function fncExec(ByVal strSQL As String) As Integer
+        Dim cnn = fncConnection()
+        Try
+            Return New Oracle.DataAccess.Client.OracleCommand(strSQL, cnn).ExecuteNonQuery()
+        Finally
+            cnn.Close()
+        End Try
+    End Function
+    Public Function fncQuery(ByVal strSQL As String) As DataTable
+        Dim cnn = fncConnection()
+        Dim dtb As New DataTable
+        Try
+            Call New Oracle.DataAccess.Client.OracleDataAdapter(strSQL, cnn).Fill(dtb)
+        Finally
+            cnn.Close()
+        End Try
+        Return dtb
+    End Function
+
+    '------------------------------------------------------------------
+    ' The form, started and shown as the program does (Load, Shown).
+    '------------------------------------------------------------------
+    Public Function fncStartForm() As frmMT0402
+        Dim frm As New frmMT0402
+        frm.Show()
+        Application.DoEvents()
+        Return frm
+    End Function
+
+    ''' <summary>Presses a key on a control (its KeyDown, with the form's key preview first).</summary>
+    Public Sub subKey(ByVal ctl As Control, ByVal keyData As Keys)
+        Dim frm As Form = ctl.FindForm()
+        Dim e As New KeyEventArgs(keyData)
+        Dim mthKeyDown = GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        If frm IsNot Nothing AndAlso frm IsNot ctl AndAlso frm.KeyPreview Then mthKeyDown.Invoke(frm, {e})
+        If Not e.Handled Then mthKeyDown.Invoke(ctl, {e})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Types a value into a field and leaves it (Validating, Validated) as Tab does.</summary>
+    Public Sub subType(ByVal ctl As Control, ByVal strText As String)
+        ctl.Focus()
+        ctl.Text = strText
+        ctl.FindForm().SelectNextControl(ctl, True, True, True, True)
+        Application.DoEvents()
+    End Sub
+
+    '------------------------------------------------------------------
+    ' Modal dialogs: a message box is answered Yes (OK) and its text kept; the other dialogs take
+    ' the queued answers in turn, and are closed when none is left.
+    '------------------------------------------------------------------
+    Public Sub subAnswer(ByVal ParamArray objAnswers() As Action(Of Form))
+        For Each objAnswer In objAnswers
+            mqueAnswers.Enqueue(objAnswer)
+        Next
+    End Sub
+    Public Function fncMessageText(ByVal frm As Form) As String
+        Dim fld = frm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        If fld Is Nothing Then Return Nothing
+        Return CStr(fld.GetValue(frm))
+    End Function
+    Private Sub mtmrDialog_Tick(sender As Object, e As EventArgs) Handles mtmrDialog.Tick
+        Dim frmTop As Form = Nothing
+        For Each frm As Form In New ArrayList(Application.OpenForms)
+            If frm.Visible AndAlso frm.Modal Then frmTop = frm
+        Next
+        If frmTop Is Nothing Then Exit Sub
+        mtmrDialog.Stop()
+        Try
+            Dim strText As String = fncMessageText(frmTop)
+            If strText IsNot Nothing Then gstrMessages.Add(strText)
+            If strText IsNot Nothing Then
+                frmTop.DialogResult = DialogResult.Yes
+            ElseIf mqueAnswers.Count > 0 Then
+                mqueAnswers.Dequeue()(frmTop)
+            Else
+                frmTop.Close()
+            End If
+        Finally
+            mtmrDialog.Start()
+        End Try
+    End Sub
+End Module
