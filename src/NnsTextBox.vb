@@ -4,9 +4,9 @@ Imports System.Globalization
 Namespace NnsTextBox
 
     ''' <summary>
-    ''' Entry field of the header. NnsMode decides what may be typed and what is checked when the
-    ''' field is left: numbers within NnsMinValue..NnsMaxValue, real dates shown as NnsFormat, or text
-    ''' of at most NnsMaxByte Shift_JIS bytes. An empty field always passes; the form checks emptiness.
+    ''' Entry field. NnsMode decides what may be typed and what is checked on leaving: numbers in
+    ''' NnsMinValue..NnsMaxValue, real dates shown as NnsFormat, text of at most NnsMaxByte Shift_JIS
+    ''' bytes. An empty field always passes (the form checks emptiness).
     ''' </summary>
     Public Class NnsTextBox
         Inherits TextBox
@@ -21,9 +21,7 @@ Namespace NnsTextBox
             Num
             All
         End Enum
-        ''' <summary>
-        ''' Kept for the designers. No mode evaluates formulas, so both values accept the same keys.
-        ''' </summary>
+        ''' <summary>No mode evaluates formulas: both values accept the same keys.</summary>
         Public Enum CHAR_MODE
             計算式不可
             All
@@ -32,10 +30,7 @@ Namespace NnsTextBox
         '----------------------------
         ' Shared
         '----------------------------
-        ''' <summary>
-        ''' Exit check of every field. The form turns it off while F1, F3 or the staff key is being
-        ''' pressed, so those keys work while a field holds a wrong value.
-        ''' </summary>
+        ''' <summary>Exit check of every field; the form turns it off while F1, F3 or the staff key is pressed.</summary>
         Public Shared NnsExitCheckSh As Boolean = True
         Private Shared mobjSJIS As System.Text.Encoding = fncGetSJIS()
 
@@ -45,10 +40,7 @@ Namespace NnsTextBox
         Public Property NnsCharMode As CHAR_MODE = CHAR_MODE.計算式不可
         ''' <summary>Number of decimal places allowed; 0 refuses the decimal point.</summary>
         Public Property NnsDecimal As Integer = 0
-        ''' <summary>
-        ''' Kept for the designers and not applied: an emptied field stays empty so that the form's own
-        ''' "入力がありません" checks still see it.
-        ''' </summary>
+        ''' <summary>Not applied: an emptied field stays empty for the form's own "入力がありません" checks.</summary>
         Public Property NnsDefault As String = ""
         ''' <summary>True after the field was left (or checked) holding a wrong value.</summary>
         Public Property NnsErrValue As Boolean = False
@@ -74,9 +66,9 @@ Namespace NnsTextBox
             End Try
         End Function
 
-        '==========================================================================================
+        '----------------------------
         '   Shift_JIS バイト数
-        '==========================================================================================
+        '----------------------------
         Public Shared Function fncByteCount(ByVal strText As String) As Integer
             Dim intCnt As Integer = 0
             If String.IsNullOrEmpty(strText) Then Return 0
@@ -87,15 +79,9 @@ Namespace NnsTextBox
             Return intCnt
         End Function
 
-        Private ReadOnly Property mblnNumMode As Boolean
-            Get
-                Return NnsMode = USE_MODE.数字 OrElse NnsMode = USE_MODE.Num
-            End Get
-        End Property
-
-        '==========================================================================================
+        '----------------------------
         '   入力文字制限
-        '==========================================================================================
+        '----------------------------
         Protected Overrides Sub OnKeyPress(ByVal e As KeyPressEventArgs)
             MyBase.OnKeyPress(e)
             If e.Handled Then Exit Sub
@@ -134,9 +120,7 @@ Namespace NnsTextBox
             End Select
         End Function
 
-        ''' <summary>
-        ''' Text put in by paste or IME is cut back to NnsMaxByte bytes.
-        ''' </summary>
+        ''' <summary>Text put in by paste or IME is cut back to NnsMaxByte bytes.</summary>
         Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
             If (NnsMode = USE_MODE.文字列 OrElse NnsMode = USE_MODE.All) AndAlso _
                 NnsMaxByte > 0 AndAlso fncByteCount(Me.Text) > NnsMaxByte Then
@@ -151,9 +135,9 @@ Namespace NnsTextBox
             MyBase.OnTextChanged(e)
         End Sub
 
-        '==========================================================================================
+        '----------------------------
         '   値チェック    True = 正しい値（書式を整える）
-        '==========================================================================================
+        '----------------------------
         Public Function fncCheckValue() As Boolean
             Dim strText As String = Me.Text.Trim
             Dim decValue As Decimal
@@ -182,9 +166,7 @@ Namespace NnsTextBox
             Return True
         End Function
 
-        ''' <summary>
-        ''' yyyymmdd or yyyy/M/d as the number yyyymmdd; 0 when it is not a real date.
-        ''' </summary>
+        ''' <summary>yyyymmdd or yyyy/M/d as the number yyyymmdd; 0 when it is not a real date.</summary>
         Private Shared Function fncDateValue(ByVal strText As String) As Long
             Dim strPart() As String
             Dim intY, intM, intD As Integer
@@ -206,9 +188,9 @@ Namespace NnsTextBox
             Return CLng(intY) * 10000 + intM * 100 + intD
         End Function
 
-        '==========================================================================================
+        '----------------------------
         '   EXIT チェック
-        '==========================================================================================
+        '----------------------------
         Protected Overrides Sub OnValidating(ByVal e As CancelEventArgs)
             If fncCheckValue() Then
                 NnsErrValue = False
@@ -225,9 +207,9 @@ Namespace NnsTextBox
             MyBase.OnValidating(e)
         End Sub
 
-        '==========================================================================================
+        '----------------------------
         '   FOCUS
-        '==========================================================================================
+        '----------------------------
         Protected Overrides Sub OnEnter(ByVal e As EventArgs)
             MyBase.OnEnter(e)
             If NnsSelAll Then

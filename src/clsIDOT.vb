@@ -206,16 +206,23 @@ Namespace clsIDOT
         End Function
 
         '==========================================================================================
-        '   印刷済: 会社 mintKaisya の区分 intKUBN1 / intKUBN2 で DENPR = 1 の生きている行を 0 にする
+        '   印刷済: 最後に印刷した伝票 (gdtbPrint の店舗・伝票日付・伝票番号) の区分 intKUBN1 / intKUBN2 の
+        '   生きている行を DENPR = 0 にし、新規の印刷で再び選ばれないようにする
         '==========================================================================================
         Public Function FncIdotz_Update_DENPR(ByVal intKUBN1 As Integer, ByVal intKUBN2 As Integer) As Boolean
             Try
-                Dim cmd As New Oracle.DataAccess.Client.OracleCommand("UPDATE IDOTZ SET DENPR = 0, UPDDT = CURRENT_TIMESTAMP" & _
-                                             " WHERE KAISYA = :KAISYA AND KUBN IN (:KUBN1, :KUBN2) AND DENPR = 1" & mstrLIVE, fncConnection())
-                cmd.Parameters.Add("KAISYA", mintKaisya)
-                cmd.Parameters.Add("KUBN1", intKUBN1)
-                cmd.Parameters.Add("KUBN2", intKUBN2)
-                cmd.ExecuteNonQuery()
+                For Each row As DataRow In gdtbPrint.Rows
+                    Dim cmd As New Oracle.DataAccess.Client.OracleCommand("UPDATE IDOTZ SET DENPR = 0, UPDDT = CURRENT_TIMESTAMP" & _
+                                                 " WHERE KAISYA = :KAISYA AND KUBN IN (:KUBN1, :KUBN2) AND TENPO = :TENPO" & _
+                                                 " AND DDATE = :DDATE AND DENP = :DENP AND DENPR = 1" & mstrLIVE, fncConnection())
+                    cmd.Parameters.Add("KAISYA", mintKaisya)
+                    cmd.Parameters.Add("KUBN1", intKUBN1)
+                    cmd.Parameters.Add("KUBN2", intKUBN2)
+                    cmd.Parameters.Add("TENPO", CInt(row("TENPO")))
+                    cmd.Parameters.Add("DDATE", CInt(row("DDATE")))
+                    cmd.Parameters.Add("DENP", CInt(row("DENP")))
+                    cmd.ExecuteNonQuery()
+                Next
                 Return True
             Catch ex As Exception
                 Console.Error.WriteLine("FncIdotz_Update_DENPR: " & ex.Message)

@@ -14,9 +14,8 @@ Namespace cntFkeyPanel
         ''' <summary>An enabled key was pressed (keyboard or click); e is the key number 1-24.</summary>
         Public Event cntFkey_Down(ByVal e As Integer)
         ''' <summary>
-        ''' True when the pointer enters or presses key intI's button (before the button takes the
-        ''' focus) and when that key is pressed on the keyboard; False when the pointer leaves and
-        ''' after the key's work is done.
+        ''' True when the pointer enters key intI's button (before a press gives it the focus) or the
+        ''' key is pressed on the keyboard; False when the pointer leaves and after the key's work.
         ''' </summary>
         Public Event cntFkey_Mouse(ByVal e As Boolean, ByVal intI As Integer)
 
@@ -40,12 +39,13 @@ Namespace cntFkeyPanel
         Private mpbrBar As New ProgressBar
         Private mintShift As Integer = 0                '0 = F1-F12, 12 = シフト表示
         Private mintMouseKey As Integer = 0             'cntFkey_Mouse(True) 通知済みのキー
+        Private mptClick As Point                       'Mono はクリック後に同じ位置で MouseMove を送る
 
         Public Sub New()
             Dim i As Integer
 
             Me.SuspendLayout()
-            Me.SetStyle(ControlStyles.Selectable, False)            '余白・無効キーのクリックでフォーカスを取らない
+            Me.SetStyle(ControlStyles.Selectable, False)    '無効キーのクリックでフォーカスを取らない
             For i = 1 To C_KEY
                 mbtnKey(i) = New Button
                 With mbtnKey(i)
@@ -56,7 +56,7 @@ Namespace cntFkeyPanel
                     .TextAlign = ContentAlignment.MiddleCenter
                 End With
                 AddHandler mbtnKey(i).MouseEnter, AddressOf btnKey_MouseEnter
-                AddHandler mbtnKey(i).MouseMove, AddressOf btnKey_MouseEnter
+                AddHandler mbtnKey(i).MouseMove, AddressOf btnKey_MouseMove
                 AddHandler mbtnKey(i).MouseLeave, AddressOf btnKey_MouseLeave
                 AddHandler mbtnKey(i).Click, AddressOf btnKey_Click
                 Me.Controls.Add(mbtnKey(i))
@@ -76,9 +76,9 @@ Namespace cntFkeyPanel
             mcntFP_Init()
         End Sub
 
-        '==========================================================================================
+        '----------------------------
         '   初期化
-        '==========================================================================================
+        '----------------------------
         Public Sub mcntFP_Init()
             Dim i As Integer
             For i = 0 To 24
@@ -96,9 +96,9 @@ Namespace cntFkeyPanel
             subDispMsg()
         End Sub
 
-        '==========================================================================================
+        '----------------------------
         '   表示   1 = F1-F12, 2 = シフトキー, 5 = メッセージ行, 6 = プログレスバー
-        '==========================================================================================
+        '----------------------------
         Public Sub cntsubFP_Disp(ByVal intMode As Integer)
             Select Case intMode
                 Case 1
@@ -152,14 +152,13 @@ Namespace cntFkeyPanel
             Return mcntFPintF_FUNC(0) AndAlso mcntFPintF_FUNC(intNo)
         End Function
 
-        '==========================================================================================
+        '----------------------------
         '   キー押下（キーボード）  while the shifted keys show, 1-12 become 13-24
-        '==========================================================================================
+        '----------------------------
         Public Sub cntFkey_Down_Chk(ByVal intNo As Integer)
             If intNo >= 1 AndAlso intNo <= C_KEY Then intNo += mintShift
             If Not fncKeyOK(intNo) Then Exit Sub
-            ' A key on the keyboard counts as pressing its button, so the form can switch off the
-            ' exit check of the field before the key's work moves the focus.
+            ' As a press of its button: the form can switch off the exit check before the work.
             subMouse(True, intNo)
             RaiseEvent cntFkey_Down(intNo)
             subMouse(False, intNo)
@@ -172,20 +171,21 @@ Namespace cntFkeyPanel
             End If
         End Sub
 
-        '==========================================================================================
+        '----------------------------
         '   マウス
-        '==========================================================================================
+        '----------------------------
         Private Function fncBtnNo(ByVal sender As Object) As Integer
             Return CInt(CType(sender, Control).Tag) + mintShift
         End Function
 
-        ''' <summary>
-        ''' Enter, or any move after a click: the button takes the focus only at the press that
-        ''' follows, so the form hears True first.
-        ''' </summary>
+        ' Enter, or a real move after a click: the form hears True before a press takes the focus.
         Private Sub btnKey_MouseEnter(ByVal sender As Object, ByVal e As EventArgs)
+            subMouse(True, fncBtnNo(sender))
+        End Sub
+
+        Private Sub btnKey_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs)
             Dim intNo As Integer = fncBtnNo(sender)
-            If mintMouseKey <> intNo Then subMouse(True, intNo)
+            If mintMouseKey <> intNo AndAlso Control.MousePosition <> mptClick Then subMouse(True, intNo)
         End Sub
 
         Private Sub btnKey_MouseLeave(ByVal sender As Object, ByVal e As EventArgs)
@@ -195,6 +195,7 @@ Namespace cntFkeyPanel
         Private Sub btnKey_Click(ByVal sender As Object, ByVal e As EventArgs)
             Dim intNo As Integer = fncBtnNo(sender)
             If fncKeyOK(intNo) Then RaiseEvent cntFkey_Down(intNo)
+            mptClick = Control.MousePosition
             subMouse(False, intNo)
         End Sub
 
@@ -203,9 +204,9 @@ Namespace cntFkeyPanel
             RaiseEvent cntFkey_Mouse(blnOn, intNo)
         End Sub
 
-        '==========================================================================================
+        '----------------------------
         '   レイアウト（自身の大きさから）
-        '==========================================================================================
+        '----------------------------
         Protected Overrides Sub OnLayout(ByVal e As LayoutEventArgs)
             MyBase.OnLayout(e)
             subLayout()
@@ -230,7 +231,7 @@ Namespace cntFkeyPanel
                 mbtnKey(i).SetBounds(intX, C_MARGIN, intKeyW, intKeyH)
                 intX += intKeyW + If(i Mod 4 = 0, C_GROUP, C_GAP)
             Next
-            If mpbrBar.Visible Then
+            If mcntFPintPbar(0) > 0 Then
                 Dim intBarW As Integer = intMsgW \ 4
                 mpbrBar.SetBounds(intW - C_MARGIN - intBarW, intMsgY, intBarW, intMsgH)
                 intMsgW -= intBarW + C_GAP

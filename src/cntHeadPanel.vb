@@ -16,7 +16,7 @@ Namespace cntHaedPanel
             Dim fntNormal As New Font("ＭＳ ゴシック", 11.25!, FontStyle.Regular, GraphicsUnit.Point, CType(128, Byte))
 
             Me.SuspendLayout()
-            Me.SetStyle(ControlStyles.Selectable, False)            'クリックでフォーカスを取らない
+            Me.SetStyle(ControlStyles.Selectable, False)    'クリックでフォーカスを取らない
             For i = 0 To 9
                 mlblName(i) = New Label
                 With mlblName(i)
@@ -29,9 +29,7 @@ Namespace cntHaedPanel
                     Case 0
                         mlblName(i).Font = New Font("ＭＳ ゴシック", 20.25!, FontStyle.Bold, GraphicsUnit.Point, CType(128, Byte))
                         mlblName(i).ForeColor = Color.Navy
-                    Case 2
-                        mlblName(i).TextAlign = ContentAlignment.MiddleRight
-                    Case 3, 5, 7
+                    Case 2, 3, 5, 7
                         mlblName(i).TextAlign = ContentAlignment.MiddleRight
                     Case 4, 6, 8
                         mlblName(i).BorderStyle = BorderStyle.Fixed3D
@@ -47,9 +45,9 @@ Namespace cntHaedPanel
             mcntHP_Init()
         End Sub
 
-        '==========================================================================================
+        '----------------------------
         '   初期化・表示
-        '==========================================================================================
+        '----------------------------
         Public Sub mcntHP_Init()
             Dim i As Integer
             For i = 0 To 9
@@ -66,9 +64,9 @@ Namespace cntHaedPanel
             Me.Refresh()
         End Sub
 
-        '==========================================================================================
+        '----------------------------
         '   レイアウト（自身の大きさから）
-        '==========================================================================================
+        '----------------------------
         Protected Overrides Sub OnLayout(ByVal e As LayoutEventArgs)
             MyBase.OnLayout(e)
             If mlblName(9) Is Nothing Then Exit Sub
@@ -76,19 +74,19 @@ Namespace cntHaedPanel
             Dim intW As Integer = Me.ClientSize.Width
             Dim intH As Integer = Me.ClientSize.Height
             Dim intRowH As Integer = Math.Max(16, (intH - C_MARGIN * 4) \ 3)
-            Dim intLeftW As Integer = intW * 45 \ 100
+            Dim intMidX As Integer = intW * 26 \ 100            '左下は画面側のラベル（プリンター、処理区分）
+            Dim intX As Integer = intW * 52 \ 100
             Dim intLblW As Integer = intW * 11 \ 100
             Dim intValW As Integer = intW * 8 \ 100
-            Dim intX As Integer = intLeftW + C_MARGIN * 2
+            Dim intVerW As Integer = intW * 9 \ 100
             Dim intNameW As Integer = Math.Max(10, intW - C_MARGIN - (intX + intLblW + intValW + C_MARGIN * 2))
-            Dim intTitleH As Integer = Math.Max(20, intH - intRowH - C_MARGIN * 3)
-            Dim intY As Integer
+            Dim intY As Integer = C_MARGIN + 2 * (intRowH + C_MARGIN)
             Dim i As Integer
 
-            '---- 左：タイトル、会社名 / バージョン
-            mlblName(0).SetBounds(C_MARGIN, C_MARGIN, intLeftW, intTitleH)
-            mlblName(1).SetBounds(C_MARGIN, C_MARGIN * 2 + intTitleH, intLeftW * 6 \ 10, intRowH)
-            mlblName(2).SetBounds(C_MARGIN + intLeftW * 6 \ 10, C_MARGIN * 2 + intTitleH, intLeftW * 4 \ 10, intRowH)
+            '---- 左上：タイトル（2 行分）、中下：会社名、バージョン
+            mlblName(0).SetBounds(C_MARGIN, C_MARGIN, intX - C_MARGIN * 2, intRowH * 2 + C_MARGIN)
+            mlblName(1).SetBounds(intMidX, intY, intX - intMidX - intVerW - C_MARGIN, intRowH)
+            mlblName(2).SetBounds(intX - intVerW - C_MARGIN, intY, intVerW, intRowH)
             '---- 右：店舗、端末、担当者
             For i = 0 To 2
                 intY = C_MARGIN + i * (intRowH + C_MARGIN)

@@ -1,17 +1,15 @@
-' Stands in for DataDynamics.ActiveReports (the ActiveReports reporting engine, not available here):
-' the report base class. A report loads its layout (an XML .rpx embedded in its assembly), gets a
-' DataTable as DataSource, and Run lays the rows out into page images in Document.
-' Written from its callers (rptMT0402.vb, rptMT0402.Designer.vb and frmMT0402.fncPrint) only.
+' Stands in for DataDynamics.ActiveReports (the ActiveReports reporting engine, not available here),
+' written from its callers only: the report base class. It loads its layout (an XML .rpx embedded in
+' its assembly), and Run lays the rows of DataSource out into page images in Document.
 
 Public Class ActiveReport
 
     Private mcolSections As New SectionCollection
     Private mdocDocument As New Global.DataDynamics.ActiveReports.Document.Document
 
-    '---- page set-up from the layout, 1/100 inch, paper given upright (A4 by default)
-    Friend msngPaperWidth As Single = 827
-    Friend msngPaperHeight As Single = 1169
-    Friend msngMargin() As Single = {40, 40, 40, 40}     ' left, top, right, bottom
+    ' page set-up from the layout in 1/100 inch: paper upright (A4), margins left, top, right, bottom
+    Friend msngPaper() As Single = {827, 1169}
+    Friend msngMargin() As Single = {40, 40, 40, 40}
 
     ' Raised once at the start of Run, before any data is read.
     Public Event DataInitialize(ByVal sender As Object, ByVal e As EventArgs)
@@ -41,12 +39,8 @@ Public Class ActiveReport
         End Using
 
         Dim xmlReport As Xml.XmlElement = xmlLayout.DocumentElement
-        msngPaperWidth = fncAttr(xmlReport, "PaperWidth", msngPaperWidth)
-        msngPaperHeight = fncAttr(xmlReport, "PaperHeight", msngPaperHeight)
-        Dim strMargins() As String = {"MarginLeft", "MarginTop", "MarginRight", "MarginBottom"}
-        For intX As Integer = 0 To 3
-            msngMargin(intX) = fncAttr(xmlReport, strMargins(intX), msngMargin(intX))
-        Next
+        msngPaper = Array.ConvertAll(fncAttr(xmlReport, "PaperSize", "827,1169").Split(","c), Function(strX) CSng(Val(strX)))
+        msngMargin = Array.ConvertAll(fncAttr(xmlReport, "Margins", "40,40,40,40").Split(","c), Function(strX) CSng(Val(strX)))
         mdocDocument.Printer.Landscape = (xmlReport.GetAttribute("Orientation") = "Landscape")
 
         mcolSections.Clear()
@@ -65,12 +59,7 @@ Public Class ActiveReport
 
     ' A section or control of this assembly by its element name (ReportHeader ... Label, Line ...).
     Private Function fncNew(ByVal strElement As String) As Object
-        Dim typItem As Type = GetType(ActiveReport).Assembly.GetType("DataDynamics.ActiveReports." & strElement)
-        If typItem Is Nothing OrElse Not (typItem.IsSubclassOf(GetType(Section)) OrElse typItem.IsSubclassOf(GetType(ReportControl))) _
-            OrElse typItem.IsAbstract Then
-            Throw New InvalidOperationException("unknown element in report layout: " & strElement)
-        End If
-        Return Activator.CreateInstance(typItem)
+        Return Activator.CreateInstance(GetType(ActiveReport).Assembly.GetType("DataDynamics.ActiveReports." & strElement, True))
     End Function
 
     '---- Run: DataInitialize, a pass that only counts pages, then the pass that draws them

@@ -1,7 +1,6 @@
-' Stands in for DataDynamics.ActiveReports (the ActiveReports reporting engine, not available here):
-' the report controls Label, TextBox, Line and Shape, read from the layout and drawn onto a page.
-' Written from its callers (rptMT0402.vb and rptMT0402.Designer.vb) only. Positions and sizes are
-' in 1/100 inch (one pixel of the 100 dpi page) from the section's top left corner.
+' Stands in for DataDynamics.ActiveReports (the ActiveReports reporting engine, not available here),
+' written from its callers only: the report controls, drawn onto a page. Positions and sizes in
+' 1/100 inch (one pixel of the 100 dpi page) from the section's top left corner.
 
 '---- ReportControl: what every control has
 Public MustInherit Class ReportControl
@@ -69,10 +68,10 @@ Public Class TextBox
     Private mobjValue As Object
 
     Public Property DataField As String = ""
-    Public Property OutputFormat As String = ""     ' .NET format ("#,##0"); empty: plain digits
+    Public Property OutputFormat As String = ""   ' .NET format ("#,##0"); empty: plain digits
     Public Property SummaryType As SummaryType
     Public Property SummaryRunning As SummaryRunning
-    Public Property SummaryGroup As String = ""     ' name of the GroupHeader a summary covers
+    Public Property SummaryGroup As String = ""   ' name of the GroupHeader a summary covers
 
     Public Property Value As Object
         Get
@@ -91,7 +90,6 @@ Public Class TextBox
             End If
         End Set
     End Property
-
 
 End Class
 
@@ -145,18 +143,4 @@ Public Class Shape
         End If
     End Sub
 
-End Class
-
-'---- ControlCollection: Controls(index) in layout order, or Controls(name)
-Public Class ControlCollection
-    Inherits System.Collections.ObjectModel.Collection(Of ReportControl)
-
-    Default Public Overloads ReadOnly Property Item(ByVal strName As String) As ReportControl
-        Get
-            For Each ctlItem As ReportControl In Me
-                If String.Equals(ctlItem.Name, strName, StringComparison.OrdinalIgnoreCase) Then Return ctlItem
-            Next
-            Throw New ArgumentException("control not in the section: " & strName)
-        End Get
-    End Property
 End Class

@@ -1,7 +1,6 @@
 ' Stands in for DataDynamics.ActiveReports.Document (the ActiveReports page document, not available
-' here): the pages a report's Run produced, the printer settings, and printing to a printer
-' stand-in that writes each page as a PNG into the folder PRINT beside the program.
-' Written from its callers (frmMT0402.fncPrint and frmViewMT0402) only.
+' here), written from its callers only: the pages of a run, the printer settings, and a printer
+' stand-in that writes the pages as PNG files into the folder PRINT beside the program.
 
 Imports System.IO
 
@@ -9,8 +8,8 @@ Namespace Document
 
     '---- Printer: the settings the report is laid out for
     Public Class Printer
-        Public Property Landscape As Boolean            ' paper sideways (set before Run)
-        Public Property PrinterName As String = ""      ' kept; the stand-in always writes to PRINT
+        Public Property Landscape As Boolean   ' paper sideways (set before Run)
+        Public Property PrinterName As String = ""   ' kept; the stand-in always writes to PRINT
     End Class
 
     '---- Document: the pages as 100 dpi images (A4 landscape: 1169 x 827 pixels)

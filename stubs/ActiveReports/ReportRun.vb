@@ -1,34 +1,33 @@
-' Stands in for DataDynamics.ActiveReports (the ActiveReports reporting engine, not available here):
-' one layout pass of ActiveReport.Run. The count pass (objCount Nothing) only counts pages and notes
-' the pages of each group instance; the draw pass draws and takes group page totals from it.
-' Per row: footers of the groups that end (innermost first), headers of those that begin, Detail.
-' Per section: values bound, Format, page break (NewPage Before, a pending After, or no room; never
-' for a section of height 0), continued groups' headers repeated, summaries, BeforePrint, draw, AfterPrint.
+' Stands in for DataDynamics.ActiveReports (the ActiveReports reporting engine, not available here),
+' written from its callers only: one layout pass of ActiveReport.Run: the count pass (objCount Nothing) counts pages and notes the
+' pages of each group instance, the draw pass draws and takes group page totals from it.
+' A section: values bound, Format, page break (NewPage Before, a pending After, or no room; never for
+' height 0), continued groups' headers repeated, summaries, BeforePrint, draw, AfterPrint.
 
 Friend Class clsReportRun
 
     Private mrptReport As ActiveReport
     Private mdtbData As DataTable
-    Private mobjCount As clsReportRun               ' the count pass; Nothing while counting
+    Private mobjCount As clsReportRun   ' the count pass; Nothing while counting
 
     Private mlstHeaders As New List(Of GroupHeader) ' by level, outermost first
-    Private msecFooters() As GroupFooter            ' by level
-    Private msecBands(4) As Section                 ' by the index of its type in mtypBands
+    Private msecFooters() As GroupFooter   ' by level
+    Private msecBands(4) As Section   ' by the index of its type in mtypBands
     Private Shared mtypBands() As Type = {GetType(ReportHeader), GetType(PageHeader), GetType(Detail), GetType(PageFooter), GetType(ReportFooter)}
-    Private mintStart()() As Integer                ' (level)(row): first row of the row's group instance
-    Private mblnOpen() As Boolean                   ' by level
+    Private mintStart()() As Integer   ' (level)(row): first row of the row's group instance
+    Private mblnOpen() As Boolean   ' by level
 
-    Friend mdicFirst As New Dictionary(Of String, Integer)   ' "level:first row" -> page numbers
+    Friend mdicFirst As New Dictionary(Of String, Integer)   ' "level:first row" (report: "") -> pages
     Friend mdicLast As New Dictionary(Of String, Integer)
     Friend mintPage As Integer
     Friend mlstPages As New List(Of Bitmap)
 
-    Private mintRow As Integer = -1                 ' current row
+    Private mintRow As Integer = -1   ' current row
     Private mgrpPage As Graphics
     Private msngY, msngBottom As Single
-    Private mblnBody As Boolean                     ' the page holds more than page header and repeats
-    Private mblnBreak As Boolean                    ' a page break is pending
-    Private mblnRepeat As Boolean                   ' continued groups not yet repeated on this page
+    Private mblnBody As Boolean   ' the page holds more than page header and repeats
+    Private mblnBreak As Boolean   ' a page break is pending
+    Private mblnRepeat As Boolean   ' continued groups not yet repeated on this page
 
     Friend Sub New(ByVal rptReport As ActiveReport, ByVal dtbData As DataTable, ByVal objCount As clsReportRun)
         mrptReport = rptReport
@@ -45,7 +44,7 @@ Friend Class clsReportRun
         Dim intLevels As Integer = mlstHeaders.Count
         ReDim msecFooters(intLevels - 1), mblnOpen(intLevels - 1), mintStart(intLevels - 1)
         For intX As Integer = 0 To Math.Min(intLevels, lstFooters.Count) - 1
-            msecFooters(intLevels - 1 - intX) = lstFooters(intX)     ' footers pair innermost first
+            msecFooters(intLevels - 1 - intX) = lstFooters(intX)   ' footers pair innermost first
         Next
 
         ' a group begins where its DataField changes or an outer group begins
@@ -66,7 +65,7 @@ Friend Class clsReportRun
         Dim intLevels As Integer = mlstHeaders.Count
         subStartPage()
         For intRow As Integer = 0 To mdtbData.Rows.Count - 1
-            Dim intLevel As Integer = intLevels         ' the outermost group that begins here
+            Dim intLevel As Integer = intLevels   ' the outermost group that begins here
             For intX As Integer = intLevels - 1 To 0 Step -1
                 If mintStart(intX)(intRow) = intRow Then intLevel = intX
             Next
@@ -95,13 +94,13 @@ Friend Class clsReportRun
     Private Sub subStartPage()
         mintPage += 1
         Dim blnLandscape As Boolean = mrptReport.Document.Printer.Landscape
-        Dim sngPageH As Single = If(blnLandscape, mrptReport.msngPaperWidth, mrptReport.msngPaperHeight)
+        Dim sngPageH As Single = mrptReport.msngPaper(If(blnLandscape, 0, 1))
         msngY = mrptReport.msngMargin(1)
         msngBottom = sngPageH - mrptReport.msngMargin(3) - If(msecBands(3) Is Nothing, 0, msecBands(3).Height)
         mblnBody = False
         mblnRepeat = Array.IndexOf(mblnOpen, True) >= 0
         If mobjCount IsNot Nothing Then
-            Dim bmpPage As New Bitmap(CInt(If(blnLandscape, mrptReport.msngPaperHeight, mrptReport.msngPaperWidth)), CInt(sngPageH))
+            Dim bmpPage As New Bitmap(CInt(mrptReport.msngPaper(If(blnLandscape, 1, 0))), CInt(sngPageH))
             bmpPage.SetResolution(100, 100)
             mlstPages.Add(bmpPage)
             mgrpPage = Graphics.FromImage(bmpPage)
@@ -176,12 +175,13 @@ Friend Class clsReportRun
         Next
     End Sub
 
-    ' The current page joins the page range of every open group instance.
+    ' The current page joins the page range of the report ("") and of every open group instance.
     Private Sub subMarkPages()
-        For intX As Integer = 0 To mlstHeaders.Count - 1
-            If Not mblnOpen(intX) Then Continue For
-            If Not mdicFirst.ContainsKey(fncKey(intX)) Then mdicFirst(fncKey(intX)) = mintPage
-            mdicLast(fncKey(intX)) = mintPage
+        For intX As Integer = -1 To mlstHeaders.Count - 1
+            If intX >= 0 AndAlso Not mblnOpen(intX) Then Continue For
+            Dim strKey As String = If(intX < 0, "", fncKey(intX))
+            If Not mdicFirst.ContainsKey(strKey) Then mdicFirst(strKey) = mintPage
+            mdicLast(strKey) = mintPage
         Next
     End Sub
 
@@ -202,35 +202,26 @@ Friend Class clsReportRun
         subSummaries(secItem)
     End Sub
 
-    ' Sum: of DataField over the group instance (None), the instance so far (Group) or the report so
-    ' far (All). PageCount: Group = page number in the instance, None = its pages (from the count
-    ' pass; while counting, the pages so far), All = page number. The group: SummaryGroup, else
-    ' that of the header or footer; none: the report.
+    ' Over SummaryGroup, else the group of the header or footer, else (or with All) the report.
+    ' Sum of DataField: None = the whole instance, Group/All = so far. PageCount: Group/All = page
+    ' number in the instance, None = its number of pages (from the count pass).
     Private Sub subSummaries(ByVal secItem As Section)
         For Each txtItem As TextBox In secItem.Controls.OfType(Of TextBox)()
             If txtItem.SummaryType = SummaryType.None Then Continue For
-            Dim strGroup As String = txtItem.SummaryGroup
-            If strGroup = "" AndAlso TypeOf secItem Is GroupHeader Then strGroup = secItem.Name
-            Dim intLevel As Integer = mlstHeaders.FindIndex(Function(secX) String.Equals(secX.Name, strGroup, StringComparison.OrdinalIgnoreCase))
-            If strGroup = "" AndAlso TypeOf secItem Is GroupFooter Then intLevel = Array.IndexOf(msecFooters, secItem)
-            Dim enmRunning As SummaryRunning = txtItem.SummaryRunning
-            If mintRow < 0 Then intLevel = -1
-            If intLevel < 0 AndAlso enmRunning = SummaryRunning.Group Then enmRunning = SummaryRunning.All
+            Dim strGroup As String = If(txtItem.SummaryGroup = "", secItem.Name, txtItem.SummaryGroup)
+            Dim intLevel As Integer = mlstHeaders.FindIndex(Function(secX) secX.Name = strGroup)
+            If txtItem.SummaryGroup = "" AndAlso TypeOf secItem Is GroupFooter Then intLevel = Array.IndexOf(msecFooters, secItem)
+            If mintRow < 0 OrElse txtItem.SummaryRunning = SummaryRunning.All Then intLevel = -1
+            Dim blnWhole As Boolean = (txtItem.SummaryRunning = SummaryRunning.None)
 
             If txtItem.SummaryType = SummaryType.PageCount Then
-                If intLevel < 0 OrElse enmRunning = SummaryRunning.All Then
-                    txtItem.Value = If(enmRunning = SummaryRunning.None AndAlso mobjCount IsNot Nothing, mobjCount.mintPage, mintPage)
-                ElseIf enmRunning = SummaryRunning.None AndAlso mobjCount IsNot Nothing AndAlso mobjCount.mdicFirst.ContainsKey(fncKey(intLevel)) Then
-                    txtItem.Value = mobjCount.mdicLast(fncKey(intLevel)) - mobjCount.mdicFirst(fncKey(intLevel)) + 1
-                Else
-                    txtItem.Value = mintPage - If(mdicFirst.ContainsKey(fncKey(intLevel)), mdicFirst(fncKey(intLevel)), mintPage) + 1
-                End If
+                Dim strKey As String = If(intLevel < 0, "", fncKey(intLevel))
+                Dim objPass As clsReportRun = If(blnWhole AndAlso mobjCount IsNot Nothing AndAlso mobjCount.mdicFirst.ContainsKey(strKey), mobjCount, Me)
+                Dim intFirst As Integer = If(objPass.mdicFirst.ContainsKey(strKey), objPass.mdicFirst(strKey), mintPage)
+                txtItem.Value = If(blnWhole AndAlso objPass IsNot Me, objPass.mdicLast(strKey), mintPage) - intFirst + 1
             ElseIf mdtbData.Columns.Contains(txtItem.DataField) Then
-                Dim intFrom As Integer = If(enmRunning = SummaryRunning.All OrElse intLevel < 0, 0, mintStart(intLevel)(mintRow))
-                Dim intTo As Integer = mintRow
-                If enmRunning = SummaryRunning.None Then
-                    intTo = If(intLevel < 0, mdtbData.Rows.Count - 1, Array.LastIndexOf(mintStart(intLevel), intFrom))
-                End If
+                Dim intFrom As Integer = If(intLevel < 0, 0, mintStart(intLevel)(Math.Max(0, mintRow)))
+                Dim intTo As Integer = If(Not blnWhole, mintRow, If(intLevel < 0, mdtbData.Rows.Count - 1, Array.LastIndexOf(mintStart(intLevel), intFrom)))
                 Dim decSum As Decimal = 0D
                 For intRow As Integer = intFrom To intTo
                     If Not IsDBNull(mdtbData.Rows(intRow)(txtItem.DataField)) Then decSum += Convert.ToDecimal(mdtbData.Rows(intRow)(txtItem.DataField))

@@ -1,41 +1,38 @@
-' Stands in for DataDynamics.ActiveReports (the ActiveReports reporting engine, not available here):
-' the report sections (bands), their collection and the enumerations rptMT0402 sets.
-' Written from its callers (rptMT0402.vb and rptMT0402.Designer.vb) only.
+' Stands in for DataDynamics.ActiveReports (the ActiveReports reporting engine, not available here),
+' written from its callers only: the report sections, their collections and enumerations.
 
 '---- Enumerations
 Public Enum GroupKeepTogether
-    None = 0
-    FirstDetail = 1     ' the header needs room for its first detail too
-    All = 2
+    None
+    FirstDetail
+    All
 End Enum
 
 Public Enum NewPage
-    None = 0
-    Before = 1
-    After = 2
-    BeforeAfter = 3
+    None
+    Before
+    After
+    BeforeAfter
 End Enum
 
-' Group header printed again at the top of a page its group continues on (OnPage: not when
-' only footers follow).
+' group header repeated on the pages its group continues on (OnPage: not above footers only)
 Public Enum RepeatStyle
-    None = 0
-    OnPage = 1
-    All = 2
-    OnPageIncludeNoDetail = 3
+    None
+    OnPage
+    All
+    OnPageIncludeNoDetail
 End Enum
 
-' Range of a summary: None = the whole group instance, Group = the instance so far, All = the report so far.
 Public Enum SummaryRunning
-    None = 0
-    Group = 1
-    All = 2
+    None
+    Group
+    All
 End Enum
 
 Public Enum SummaryType
-    None = 0
-    Sum = 1
-    PageCount = 2
+    None
+    Sum
+    PageCount
 End Enum
 
 '---- Section: one band of the report with its controls
@@ -50,7 +47,7 @@ Public MustInherit Class Section
     Public Event AfterPrint(ByVal sender As Object, ByVal e As EventArgs)
 
     Public Property Name As String = ""
-    Public Property Height As Single            ' 1/100 inch
+    Public Property Height As Single   ' 1/100 inch
 
     Public ReadOnly Property Controls As ControlCollection
         Get
@@ -90,7 +87,7 @@ Public Class GroupHeader
 
     Public Property DataField As String = ""
     Public Property GroupKeepTogether As GroupKeepTogether
-    Public Property KeepTogether As Boolean     ' kept; a section is never split here
+    Public Property KeepTogether As Boolean   ' kept; a section is never split here
     Public Property NewPage As NewPage
     Public Property RepeatStyle As RepeatStyle
 End Class
@@ -113,18 +110,26 @@ Public Class ReportFooter
     Inherits Section
 End Class
 
-'---- SectionCollection: Sections(name) or Sections(index)
-Public Class SectionCollection
-    Inherits System.Collections.ObjectModel.Collection(Of Section)
+'---- Collections by index (layout order) or by Name: Sections("Detail"), Controls(11)
+Public Class NamedCollection(Of T As Class)
+    Inherits System.Collections.ObjectModel.Collection(Of T)
 
-    Default Public Overloads ReadOnly Property Item(ByVal strName As String) As Section
+    Default Public Overloads ReadOnly Property Item(ByVal strName As String) As T
         Get
-            For Each secItem As Section In Me
-                If String.Equals(secItem.Name, strName, StringComparison.OrdinalIgnoreCase) Then Return secItem
+            For Each objItem As T In Me
+                If String.Equals(CStr(CallByName(objItem, "Name", CallType.Get)), strName, StringComparison.OrdinalIgnoreCase) Then Return objItem
             Next
-            Throw New ArgumentException("section not in the layout: " & strName)
+            Throw New ArgumentException("not in the report layout: " & strName)
         End Get
     End Property
+End Class
+
+Public Class SectionCollection
+    Inherits NamedCollection(Of Section)
+End Class
+
+Public Class ControlCollection
+    Inherits NamedCollection(Of ReportControl)
 End Class
 
 '---- Layout attributes

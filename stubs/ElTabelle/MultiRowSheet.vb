@@ -1,8 +1,7 @@
 ' Stand-in for GrapeCity.Win.ElTabelle's MultiRowSheet, built on the framework's DataGridView.
-' Multi-row m, template position (c,r) = DataGridView column c, row m * (template rows) + r.
-' The DataGridView gives layout, scrolling and hit testing only: values, the current cell, editing
-' and painting are the sheet's own, so the grid never hosts an editing control (keys typed while
-' editing reach KeyDown, and the form's ActiveControl stays the sheet). Mono 6.8 tested.
+' Multi-row m, template cell (c,r) = grid column c, grid row m * (template rows) + r. The grid
+' lays out, scrolls and hit-tests; values, current cell, editing and painting are the sheet's
+' own: no editing control, so keys typed while editing reach KeyDown (works under Mono 6.8).
 Imports System.Globalization
 
 Public Class MultiRowSheet
@@ -13,53 +12,44 @@ Public Class MultiRowSheet
     Public Event LeaveCell(sender As Object, e As MLeaveCellEventArgs)
     Public Event MRowInserted(sender As Object, e As MRowInsertedEventArgs)
 
-    Private Const C_FMT As String = "0.##########"
-    Private Shared ReadOnly mcolCurrent As Color = Color.FromArgb(255, 255, 170)
-
     Private mobjData As TemplateData
-    Private mobjTemplate As Template
+    Private mobjTpl As Template
+    Private mlstCells As List(Of TemplateCell)   ' cells of mobjTpl
     Friend mstrHeadCaps(,) As String
     Private ReadOnly mlstValues As New List(Of Object())
     Friend ReadOnly mlstRowCaps As New List(Of String())
-    Private mintCurMRow As Integer = -1          ' current cell: multi-row and template index
+    Private mintCurMRow As Integer = -1          ' current cell: multi-row and template cell index
     Private mintCurIdx As Integer = -1
-    Private mstrEditText As String = ""          ' edit buffer of the current cell
-    Private mstrOrigText As String = ""
-    Private mblnSelAll As Boolean                ' whole edit text highlighted: typing replaces it
-    Private menmEditType As EditType = EditType.MREdit
-    Private mcolPattern() As Color = {Color.White}
+    Private mstrEdit As String = ""              ' edit text of the current cell
+    Private mstrOrig As String = ""
+    Private mblnSelAll As Boolean                ' edit text highlighted: typing replaces it
 
-    Public ReadOnly Property RowHeaders As RowHeaderCollection
+    Public ReadOnly Property RowHeaders As New RowHeaderCollection(Me)
     Public ReadOnly Property RowFooters As New RowFooterCollection()
-    Public ReadOnly Property ColumnHeaders As ColumnHeaderCollection
+    Public ReadOnly Property ColumnHeaders As New ColumnHeaderCollection(Me)
     Public ReadOnly Property Shortcuts As New ShortcutCollection()
+    Public Property EditType As EditType         ' ReadOnly: no editing, no check notifications
     Public Property KeepHighlighted As Boolean = True
     Public Property HighlightEditText As Boolean = True
-    ' True: arrow keys leave a cell whose text was changed; False: they do not.
-    Public Property ExitOnArrows As Boolean = True
-    ' True: Tab/Enter on the last cell of the last multi-row adds a multi-row.
-    Public Property AllowUserToAddMRows As Boolean
+    Public Property ExitOnArrows As Boolean = True   ' False: arrows do not leave a changed cell
+    Public Property AllowUserToAddMRows As Boolean   ' Tab/Enter past the end adds a multi-row
+    Public Property AlternateMRowColor As Boolean
+    Public Property MRowColorPattern As Color() = {Color.White}
 
-    '---- Construction ------------------------------------------------------------------------
     Public Sub New()
-        RowHeaders = New RowHeaderCollection(Me)
-        ColumnHeaders = New ColumnHeaderCollection(Me)
         MyBase.ReadOnly = True                   ' the DataGridView itself never edits
+        EditMode = DataGridViewEditMode.EditProgrammatically
         AllowUserToAddRows = False
         AllowUserToDeleteRows = False
         AllowUserToResizeRows = False
         AllowUserToResizeColumns = False
-        AllowUserToOrderColumns = False
-        EditMode = DataGridViewEditMode.EditProgrammatically
-        SelectionMode = DataGridViewSelectionMode.CellSelect
-        MultiSelect = False
         RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.DisableResizing
         ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing
         RowHeadersWidth = 44
         RowTemplate.Height = 21
     End Sub
 
-    '---- Template ----------------------------------------------------------------------------
+    '---- Template and multi-rows -------------------------------------------------------------
     Public Property Data As TemplateData
         Get
             Return mobjData
@@ -67,31 +57,31 @@ Public Class MultiRowSheet
         Set(value As TemplateData)
             MaxMRows = 0
             mobjData = value
-            mobjTemplate = value.mobjTemplate.fncClone()
+            mobjTpl = Nothing
+            Template = value.mobjTemplate
             Columns.Clear()
-            ReDim mstrHeadCaps(mobjTemplate.mintCols - 1, mobjTemplate.mintRows - 1)
-            For intCol As Integer = 0 To mobjTemplate.mintCols - 1
-                Columns.Add(New DataGridViewTextBoxColumn With {
-                    .Width = mobjTemplate.fncColumnWidth(intCol),
-                    .SortMode = DataGridViewColumnSortMode.NotSortable})
-                For intRow As Integer = 0 To mobjTemplate.mintRows - 1
-                    Dim intIdx As Integer = mobjTemplate.fncIndexAt(intCol, intRow)
-                    mstrHeadCaps(intCol, intRow) = If(intIdx < 0, "", mobjTemplate.mlstCells(intIdx).mstrCaption)
+            ReDim mstrHeadCaps(mobjTpl.mintCols - 1, mobjTpl.mintRows - 1)
+            For intCol As Integer = 0 To mobjTpl.mintCols - 1
+                Columns.Add(New DataGridViewTextBoxColumn With {.Width = mobjTpl.fncWidth(intCol), .SortMode = DataGridViewColumnSortMode.NotSortable})
+                For intRow As Integer = 0 To mobjTpl.mintRows - 1
+                    Dim intIdx As Integer = mobjTpl.fncIndexAt(intCol, intRow)
+                    mstrHeadCaps(intCol, intRow) = If(intIdx < 0, "", mlstCells(intIdx).mstrCaption)
                 Next
             Next
-            ColumnHeadersHeight = RowTemplate.Height * mobjTemplate.mintRows + 2
+            ColumnHeadersHeight = RowTemplate.Height * mobjTpl.mintRows + 2
         End Set
     End Property
 
-    ' Get: a copy. Set: applies CanActivate and default texts (same layout as Data).
+    ' Get: a copy. Set: CanActivate and default Text take effect (same layout as Data).
     Public Property Template As Template
         Get
-            Return mobjTemplate.fncClone()
+            Return mobjTpl.fncClone()
         End Get
         Set(value As Template)
-            If value.mlstCells.Count <> mobjTemplate.mlstCells.Count Then Throw New ArgumentException("Template layout differs from Data")
-            mobjTemplate = value.fncClone()
-            If mintCurIdx >= 0 AndAlso Not mobjTemplate.mlstCells(mintCurIdx).CanActivate Then subSetNoCurrent()
+            If mobjTpl IsNot Nothing AndAlso value.mlstCells.Count <> mlstCells.Count Then Throw New ArgumentException("Template layout differs")
+            mobjTpl = value.fncClone()
+            mlstCells = mobjTpl.mlstCells
+            If mintCurIdx >= 0 AndAlso Not mlstCells(mintCurIdx).CanActivate Then mintCurMRow = -1 : mintCurIdx = -1
             Invalidate()
         End Set
     End Property
@@ -102,33 +92,20 @@ Public Class MultiRowSheet
         End Get
         Set(value As Integer)
             Dim intOld As Integer = mlstValues.Count
-            If value < 0 Then Throw New ArgumentOutOfRangeException(NameOf(MaxMRows))
             If value = intOld Then Return
-            If mobjTemplate Is Nothing Then Throw New InvalidOperationException("Data is not set")
-            Dim intR As Integer = mobjTemplate.mintRows
+            Dim intR As Integer = mobjTpl.mintRows
             If value < intOld Then
-                If mintCurMRow >= value Then subSetNoCurrent()
+                If mintCurMRow >= value Then mintCurMRow = -1 : mintCurIdx = -1
                 mlstValues.RemoveRange(value, intOld - value)
                 mlstRowCaps.RemoveRange(value, intOld - value)
-                If value = 0 Then
-                    Rows.Clear()
-                Else
-                    For intRow As Integer = intOld * intR - 1 To value * intR Step -1
-                        Rows.RemoveAt(intRow)
-                    Next
-                End If
+                If value = 0 Then Rows.Clear()
+                For intRow As Integer = RowCount - 1 To value * intR Step -1
+                    Rows.RemoveAt(intRow)
+                Next
             Else
                 For intMRow As Integer = intOld To value - 1
-                    Dim objValues(mobjTemplate.mlstCells.Count - 1) As Object
-                    For intIdx As Integer = 0 To objValues.Length - 1
-                        objValues(intIdx) = fncNormalize(intIdx, mobjTemplate.mlstCells(intIdx).Text)
-                    Next
-                    mlstValues.Add(objValues)
-                    Dim strCaps(intR - 1) As String
-                    For intRow As Integer = 0 To intR - 1
-                        strCaps(intRow) = ""
-                    Next
-                    mlstRowCaps.Add(strCaps)
+                    mlstValues.Add(mlstCells.ConvertAll(Function(objCell) fncNormalize(objCell, objCell.Text)).ToArray())
+                    mlstRowCaps.Add(New String(intR - 1) {})
                 Next
                 Rows.Add((value - intOld) * intR)
                 RaiseEvent MRowInserted(Me, New MRowInsertedEventArgs(intOld, value - intOld))
@@ -137,38 +114,11 @@ Public Class MultiRowSheet
         End Set
     End Property
 
-    '---- Appearance and modes ----------------------------------------------------------------
-    Public Property AlternateMRowColor As Boolean
-
-    Public Property MRowColorPattern As Color()
-        Get
-            Return mcolPattern
-        End Get
-        Set(value As Color())
-            mcolPattern = If(value IsNot Nothing AndAlso value.Length > 0, value, {Color.White})
-            Invalidate()
-        End Set
-    End Property
-
-    ' ReadOnly: no cell can be edited and check cells send no notifications.
-    Public Property EditType As EditType
-        Get
-            Return menmEditType
-        End Get
-        Set(value As EditType)
-            menmEditType = value
-            If mintCurMRow >= 0 Then subLoadEdit()
-            Invalidate()
-        End Set
-    End Property
-
     '---- Cells -------------------------------------------------------------------------------
     Default Public Overloads ReadOnly Property Item(intMRow As Integer, strKey As String) As Cell
         Get
-            Dim intIdx As Integer = If(mobjTemplate Is Nothing, -1, mobjTemplate.fncIndexOf(strKey))
-            If intIdx < 0 Then Throw New ArgumentException("No cell with key " & strKey)
-            subCheckPosition(intMRow, 0)
-            Return New Cell(Me, intMRow, intIdx)
+            If intMRow < 0 OrElse intMRow >= MaxMRows Then Throw New ArgumentOutOfRangeException(NameOf(intMRow))
+            Return New Cell(Me, intMRow, fncKeyIndex(strKey))
         End Get
     End Property
 
@@ -184,25 +134,20 @@ Public Class MultiRowSheet
         End Get
     End Property
 
-    ' Set: moves to that cell of the current multi-row (through LeaveCell).
+    ' Set: moves to that cell of the current multi-row, through LeaveCell.
     Public Property ActiveCellKey As String
         Get
-            Return If(mintCurMRow < 0, "", mobjTemplate.mlstCells(mintCurIdx).mstrKey)
+            Return If(mintCurMRow < 0, "", mlstCells(mintCurIdx).mstrKey)
         End Get
         Set(value As String)
-            Dim intIdx As Integer = mobjTemplate.fncIndexOf(value)
-            If intIdx < 0 Then Throw New ArgumentException("No cell with key " & value)
-            If Not mobjTemplate.mlstCells(intIdx).CanActivate Then Return
+            Dim intIdx As Integer = fncKeyIndex(value)
             Dim intMRow As Integer = Math.Max(mintCurMRow, 0)
-            fncMove(MoveStatus.MoveDefinedCell, Function() If(intMRow < MaxMRows, fncPos(intMRow, intIdx), -1))
+            If fncCanStop(intIdx, False) Then fncMove(MoveStatus.MoveDefinedCell, Function() If(intMRow < MaxMRows, fncPos(intMRow, intIdx), -1))
         End Set
     End Property
 
-    ' Empties every cell of every multi-row.
     Public Sub Clear()
-        For Each objValues As Object() In mlstValues
-            Array.Clear(objValues, 0, objValues.Length)
-        Next
+        mlstValues.ForEach(Sub(objValues) Array.Clear(objValues, 0, objValues.Length))
         If mintCurMRow >= 0 Then subLoadEdit()
         Invalidate()
     End Sub
@@ -211,10 +156,11 @@ Public Class MultiRowSheet
         subAction(enmAction, Nothing)
     End Sub
 
-    Friend Sub subCheckPosition(intMRow As Integer, intRow As Integer)
-        If intMRow < 0 OrElse intMRow >= MaxMRows Then Throw New ArgumentOutOfRangeException(NameOf(intMRow))
-        If intRow < 0 OrElse intRow >= mobjTemplate.mintRows Then Throw New ArgumentOutOfRangeException(NameOf(intRow))
-    End Sub
+    Private Function fncKeyIndex(strKey As String) As Integer
+        Dim intIdx As Integer = mlstCells.FindIndex(Function(objCell) objCell.mstrKey = strKey)
+        If intIdx < 0 Then Throw New ArgumentException("No cell with key " & strKey)
+        Return intIdx
+    End Function
 
     Friend Function fncGetValue(intMRow As Integer, intIdx As Integer) As Object
         Return mlstValues(intMRow)(intIdx)
@@ -222,175 +168,139 @@ Public Class MultiRowSheet
 
     ' Writing the current cell also replaces its edit text.
     Friend Sub subSetValue(intMRow As Integer, intIdx As Integer, objValue As Object)
-        mlstValues(intMRow)(intIdx) = fncNormalize(intIdx, objValue)
+        mlstValues(intMRow)(intIdx) = fncNormalize(mlstCells(intIdx), objValue)
         If intMRow = mintCurMRow AndAlso intIdx = mintCurIdx Then subLoadEdit()
         Invalidate()
     End Sub
 
-    ' An empty or unfinished number reads "0".
+    ' The current cell gives its edit text; number cells give the number, "0" when empty.
     Friend Function fncGetText(intMRow As Integer, intIdx As Integer) As String
-        Dim blnCur As Boolean = intMRow = mintCurMRow AndAlso intIdx = mintCurIdx
-        If fncIsNumber(intIdx) Then
-            Dim objValue As Object = fncNormalize(intIdx, If(blnCur, mstrEditText, mlstValues(intMRow)(intIdx)))
-            Return If(objValue Is Nothing, "0", CDec(objValue).ToString(C_FMT, CultureInfo.InvariantCulture))
-        End If
-        Return If(blnCur, mstrEditText, fncText(intIdx, mlstValues(intMRow)(intIdx)))
+        Dim objValue As Object = If(intMRow = mintCurMRow AndAlso intIdx = mintCurIdx, mstrEdit, mlstValues(intMRow)(intIdx))
+        If Not mlstCells(intIdx).mstrType.StartsWith("num") Then Return If(objValue, "").ToString()
+        Return fncText(mlstCells(intIdx), If(fncNormalize(mlstCells(intIdx), objValue), 0D))
     End Function
 
     Friend Sub subSetText(intMRow As Integer, intIdx As Integer, strText As String)
-        If intMRow = mintCurMRow AndAlso intIdx = mintCurIdx Then
-            mstrEditText = If(strText, "")
-            mblnSelAll = False
-            Invalidate()
-        Else
-            subSetValue(intMRow, intIdx, strText)
-        End If
+        If intMRow <> mintCurMRow OrElse intIdx <> mintCurIdx Then subSetValue(intMRow, intIdx, strText) : Return
+        mstrEdit = If(strText, "")
+        mblnSelAll = False
+        Invalidate()
     End Sub
 
-    Private Function fncIsNumber(intIdx As Integer) As Boolean
-        Return mobjTemplate.mlstCells(intIdx).mstrType.StartsWith("num")
-    End Function
-
-    ' Number cells hold Decimal; "" and DBNull become Nothing.
-    Private Function fncNormalize(intIdx As Integer, objValue As Object) As Object
-        If objValue Is Nothing OrElse IsDBNull(objValue) OrElse (TypeOf objValue Is String AndAlso CStr(objValue) = "") Then Return Nothing
-        If Not fncIsNumber(intIdx) Then Return objValue
+    ' Number cells hold a Decimal; empty cells hold Nothing.
+    Private Shared Function fncNormalize(objCell As TemplateCell, objValue As Object) As Object
+        If objValue Is Nothing OrElse IsDBNull(objValue) OrElse objValue.Equals("") Then Return Nothing
+        If Not objCell.mstrType.StartsWith("num") Then Return objValue
         Dim decValue As Decimal
-        If Decimal.TryParse(Convert.ToString(objValue, CultureInfo.InvariantCulture), NumberStyles.Number,
-                            CultureInfo.InvariantCulture, decValue) Then Return decValue
-        Return Nothing
+        Dim blnOk As Boolean = Decimal.TryParse(Convert.ToString(objValue, CultureInfo.InvariantCulture), NumberStyles.Number, CultureInfo.InvariantCulture, decValue)
+        Return If(blnOk, CObj(decValue), Nothing)
     End Function
 
-    Private Function fncText(intIdx As Integer, objValue As Object) As String
+    Private Shared Function fncText(objCell As TemplateCell, objValue As Object) As String
         If objValue Is Nothing Then Return ""
-        Select Case mobjTemplate.mlstCells(intIdx).mstrType
-            Case "number" : Return CDec(objValue).ToString(C_FMT, CultureInfo.InvariantCulture)
-            Case "numlabel" : Return CDec(objValue).ToString("#,##0.##########", CultureInfo.InvariantCulture)
-            Case Else : Return objValue.ToString()
-        End Select
+        If objCell.mstrType = "number" Then Return CDec(objValue).ToString("0.##########", CultureInfo.InvariantCulture)
+        If objCell.mstrType = "numlabel" Then Return CDec(objValue).ToString("#,##0.##########", CultureInfo.InvariantCulture)
+        Return objValue.ToString()
     End Function
 
-    '---- Current cell and moves --------------------------------------------------------------
+    '---- Moves -------------------------------------------------------------------------------
     Private Function fncPos(intMRow As Integer, intIdx As Integer) As Integer
-        Return intMRow * mobjTemplate.mlstCells.Count + intIdx
+        Return intMRow * mlstCells.Count + intIdx
     End Function
 
-    ' fncTarget gives the position (fncPos) to move to, or -1. It is asked again after LeaveCell,
-    ' whose handler may add multi-rows.
+    ' fncTarget: position (fncPos) to go to or -1; asked again after LeaveCell (may add rows).
     Private Function fncMove(enmStatus As MoveStatus, fncTarget As Func(Of Integer)) As Boolean
-        If mobjTemplate Is Nothing Then Return False
-        Dim intPos As Integer = fncTarget()
+        Dim intPos As Integer = If(mobjTpl Is Nothing, -1, fncTarget())
         If intPos < 0 Then Return False
-        Dim intN As Integer = mobjTemplate.mlstCells.Count
         If mintCurMRow >= 0 Then
             If intPos = fncPos(mintCurMRow, mintCurIdx) Then Return True
-            If mstrEditText <> mstrOrigText Then enmStatus = MoveStatus.Modified
-            Dim objArgs As New MLeaveCellEventArgs(enmStatus)
+            Dim objArgs As New MLeaveCellEventArgs(If(mstrEdit <> mstrOrig, MoveStatus.Modified, enmStatus))
             RaiseEvent LeaveCell(Me, objArgs)
-            If objArgs.Cancel Then
-                Invalidate()
-                Return False
-            End If
+            Invalidate()
+            If objArgs.Cancel Then Return False
             subCommit()
             intPos = fncTarget()
             If intPos < 0 Then Return False
         End If
-        mintCurMRow = intPos \ intN
-        mintCurIdx = intPos Mod intN
+        mintCurMRow = intPos \ mlstCells.Count
+        mintCurIdx = intPos Mod mlstCells.Count
         subLoadEdit()
-        Dim objCell As TemplateCell = mobjTemplate.mlstCells(mintCurIdx)
-        Dim intRow As Integer = mintCurMRow * mobjTemplate.mintRows + objCell.mintRow
-        If intRow < RowCount AndAlso objCell.mintCol < ColumnCount Then
-            MyBase.CurrentCell = Rows(intRow).Cells(objCell.mintCol)   ' scrolls it into view
-        End If
-        Invalidate()
+        Dim intRow As Integer = mintCurMRow * mobjTpl.mintRows + mlstCells(mintCurIdx).mintRow
+        If intRow < RowCount Then MyBase.CurrentCell = Rows(intRow).Cells(mlstCells(mintCurIdx).mintCol)   ' scrolls to it
         RaiseEvent EnterEdit(Me, New MEnterEditEventArgs())
         Return True
     End Function
 
-    Private Sub subSetNoCurrent()
-        mintCurMRow = -1
-        mintCurIdx = -1
-        mstrEditText = ""
-        mstrOrigText = ""
-    End Sub
-
     Private Sub subLoadEdit()
-        mstrEditText = fncText(mintCurIdx, mlstValues(mintCurMRow)(mintCurIdx))
-        mstrOrigText = mstrEditText
+        mstrEdit = fncText(mlstCells(mintCurIdx), mlstValues(mintCurMRow)(mintCurIdx))
+        mstrOrig = mstrEdit
         mblnSelAll = HighlightEditText
     End Sub
 
-    ' Edited text into the current cell's value.
     Private Sub subCommit()
-        If mintCurMRow < 0 OrElse mstrEditText = mstrOrigText Then Return
-        mlstValues(mintCurMRow)(mintCurIdx) = fncNormalize(mintCurIdx, mstrEditText)
-        mstrOrigText = mstrEditText
+        If mintCurMRow < 0 OrElse mstrEdit = mstrOrig Then Return
+        mlstValues(mintCurMRow)(mintCurIdx) = fncNormalize(mlstCells(mintCurIdx), mstrEdit)
+        mstrOrig = mstrEdit
     End Sub
 
     Private Function fncCanStop(intIdx As Integer, blnTabOnly As Boolean) As Boolean
-        Dim objCell As TemplateCell = mobjTemplate.mlstCells(intIdx)
-        Return objCell.CanActivate AndAlso (objCell.mblnTabStop OrElse Not blnTabOnly)
+        Return mlstCells(intIdx).CanActivate AndAlso (mlstCells(intIdx).mblnTabStop OrElse Not blnTabOnly)
     End Function
 
-    ' Next/previous tab stop in template order, across multi-rows; -1 at the end.
-    Private Function fncTabTarget(blnForward As Boolean) As Integer
-        Dim intN As Integer = mobjTemplate.mlstCells.Count
-        Dim intPos As Integer = If(mintCurMRow < 0, -1, fncPos(mintCurMRow, mintCurIdx))
-        Do
-            intPos += If(blnForward, 1, -1)
-            If intPos < 0 OrElse intPos >= MaxMRows * intN Then Return -1
-            If fncCanStop(intPos Mod intN, True) Then Return intPos
+    ' Next/previous tab stop in template order, across multi-rows.
+    Private Function fncTabTarget(intStep As Integer) As Integer
+        Dim intPos As Integer = If(mintCurMRow < 0, -1, fncPos(mintCurMRow, mintCurIdx)) + intStep
+        Do While intPos >= 0 AndAlso intPos < MaxMRows * mlstCells.Count
+            If fncCanStop(intPos Mod mlstCells.Count, True) Then Return intPos
+            intPos += intStep
         Loop
+        Return -1
     End Function
 
-    ' First or last tab stop of the current multi-row (row 0 when there is no current cell).
+    ' First or last tab stop of the current multi-row (multi-row 0 when there is none).
     Private Function fncRowEndTarget(blnFirst As Boolean) As Integer
         Dim intMRow As Integer = Math.Max(mintCurMRow, 0)
-        If intMRow >= MaxMRows Then Return -1
-        Dim intN As Integer = mobjTemplate.mlstCells.Count
-        For intStep As Integer = 0 To intN - 1
-            Dim intIdx As Integer = If(blnFirst, intStep, intN - 1 - intStep)
-            If fncCanStop(intIdx, True) Then Return fncPos(intMRow, intIdx)
+        For intStep As Integer = 0 To mlstCells.Count - 1
+            Dim intIdx As Integer = If(blnFirst, intStep, mlstCells.Count - 1 - intStep)
+            If intMRow < MaxMRows AndAlso fncCanStop(intIdx, True) Then Return fncPos(intMRow, intIdx)
         Next
         Return -1
     End Function
 
-    ' Nearest enterable cell in a direction, on the DataGridView layout.
+    ' Nearest enterable cell in a direction on the grid.
     Private Function fncArrowTarget(intDCol As Integer, intDRow As Integer) As Integer
         If mintCurMRow < 0 Then Return -1
-        Dim intR As Integer = mobjTemplate.mintRows
-        Dim objCell As TemplateCell = mobjTemplate.mlstCells(mintCurIdx)
-        Dim intCol As Integer = objCell.mintCol
-        Dim intRow As Integer = mintCurMRow * intR + objCell.mintRow
-        Do
+        Dim intR As Integer = mobjTpl.mintRows
+        Dim intCol As Integer = mlstCells(mintCurIdx).mintCol + intDCol
+        Dim intRow As Integer = mintCurMRow * intR + mlstCells(mintCurIdx).mintRow + intDRow
+        Do While intCol >= 0 AndAlso intCol < mobjTpl.mintCols AndAlso intRow >= 0 AndAlso intRow < MaxMRows * intR
+            Dim intIdx As Integer = mobjTpl.fncIndexAt(intCol, intRow Mod intR)
+            If intIdx >= 0 AndAlso fncCanStop(intIdx, False) Then Return fncPos(intRow \ intR, intIdx)
             intCol += intDCol
             intRow += intDRow
-            If intCol < 0 OrElse intCol >= mobjTemplate.mintCols OrElse intRow < 0 OrElse intRow >= MaxMRows * intR Then Return -1
-            Dim intIdx As Integer = mobjTemplate.fncIndexAt(intCol, intRow Mod intR)
-            If intIdx >= 0 AndAlso fncCanStop(intIdx, False) Then Return fncPos(intRow \ intR, intIdx)
         Loop
+        Return -1
     End Function
 
     Private Sub subAction(enmAction As MKeyAction, enmStatus As MoveStatus?)
         Select Case enmAction
             Case MKeyAction.Tab
-                If fncTabTarget(True) < 0 AndAlso AllowUserToAddMRows AndAlso menmEditType = EditType.MREdit Then MaxMRows += 1
-                fncMove(If(enmStatus, MoveStatus.MoveTab), Function() fncTabTarget(True))
+                If fncTabTarget(1) < 0 AndAlso AllowUserToAddMRows AndAlso EditType = EditType.MREdit Then MaxMRows += 1
+                fncMove(If(enmStatus, MoveStatus.MoveTab), Function() fncTabTarget(1))
             Case MKeyAction.Home
                 fncMove(If(enmStatus, MoveStatus.MoveHome), Function() fncRowEndTarget(True))
             Case MKeyAction.End
                 fncMove(If(enmStatus, MoveStatus.MoveEnd), Function() fncRowEndTarget(False))
             Case MKeyAction.DeleteRowContent
                 If mintCurMRow < 0 Then Return
-                Array.Clear(mlstValues(mintCurMRow), 0, mlstValues(mintCurMRow).Length)
+                Array.Clear(mlstValues(mintCurMRow), 0, mlstCells.Count)
                 subLoadEdit()
                 Invalidate()
         End Select
     End Sub
 
-    '---- Keyboard ----------------------------------------------------------------------------
-    ' Every key but Alt combinations comes to OnKeyDown, so the KeyDown event sees it first.
+    '---- Keyboard, mouse, focus --------------------------------------------------------------
+    ' All keys but Alt combinations go to OnKeyDown, so the KeyDown event sees them first.
     Protected Overrides Function IsInputKey(keyData As Keys) As Boolean
         Return (keyData And Keys.Alt) <> Keys.Alt OrElse MyBase.IsInputKey(keyData)
     End Function
@@ -399,39 +309,37 @@ Public Class MultiRowSheet
         Return True
     End Function
 
-    ' Called by DataGridView.OnKeyDown after the KeyDown event; replaces the grid's own keys.
+    ' DataGridView.OnKeyDown calls this after the KeyDown event; it replaces the grid's keys.
     Protected Overrides Function ProcessDataGridViewKey(e As KeyEventArgs) As Boolean
-        If e.Handled OrElse mobjTemplate Is Nothing Then Return e.Handled
+        If e.Handled OrElse mobjTpl Is Nothing Then Return e.Handled
         Dim enmActions() As MKeyAction = Nothing
         If Shortcuts.fncTryGet(e.KeyData, enmActions) Then
             For Each enmAction As MKeyAction In enmActions
-                If enmAction >= 0 Then subAction(enmAction, If(e.KeyData = Keys.Enter, MoveStatus.MoveEnter, CType(Nothing, MoveStatus?)))
+                If enmAction >= 0 Then subAction(enmAction, If(e.KeyData = Keys.Enter, MoveStatus.MoveEnter, New MoveStatus?()))
             Next
             Return True
         End If
-        Dim blnArrowOk As Boolean = ExitOnArrows OrElse mstrEditText = mstrOrigText
+        Dim blnArrow As Boolean = ExitOnArrows OrElse mstrEdit = mstrOrig
         Select Case e.KeyData
             Case Keys.Tab : subAction(MKeyAction.Tab, MoveStatus.MoveTab)
             Case Keys.Enter : subAction(MKeyAction.Tab, MoveStatus.MoveEnter)
-            Case Keys.Shift Or Keys.Tab : fncMove(MoveStatus.MoveTab, Function() fncTabTarget(False))
+            Case Keys.Shift Or Keys.Tab : fncMove(MoveStatus.MoveTab, Function() fncTabTarget(-1))
             Case Keys.Home : subAction(MKeyAction.Home, Nothing)
             Case Keys.End : subAction(MKeyAction.End, Nothing)
-            Case Keys.Up : If blnArrowOk Then fncMove(MoveStatus.MoveUp, Function() fncArrowTarget(0, -1))
-            Case Keys.Down : If blnArrowOk Then fncMove(MoveStatus.MoveDown, Function() fncArrowTarget(0, 1))
-            Case Keys.Left : If blnArrowOk Then fncMove(MoveStatus.MoveLeft, Function() fncArrowTarget(-1, 0))
-            Case Keys.Right : If blnArrowOk Then fncMove(MoveStatus.MoveRight, Function() fncArrowTarget(1, 0))
+            Case Keys.Left, Keys.Up, Keys.Right, Keys.Down
+                Dim intK As Integer = e.KeyData - Keys.Left           ' 0 to 3: left, up, right, down
+                If blnArrow Then fncMove({MoveStatus.MoveLeft, MoveStatus.MoveUp, MoveStatus.MoveRight, MoveStatus.MoveDown}(intK),
+                                         Function() fncArrowTarget({-1, 0, 1, 0}(intK), {0, -1, 0, 1}(intK)))
             Case Keys.Escape : If mintCurMRow >= 0 Then subLoadEdit()
-            Case Keys.F2 : mblnSelAll = False
-            Case Keys.Back
-                If fncCanEdit("number") Then mstrEditText = If(mblnSelAll OrElse mstrEditText = "", "", mstrEditText.Substring(0, mstrEditText.Length - 1))
-            Case Keys.Delete
-                If fncCanEdit("number") Then mstrEditText = ""
+            Case Keys.Back, Keys.Delete
+                If Not fncCanEdit("number") Then Return True
+                mstrEdit = If(mblnSelAll OrElse e.KeyData = Keys.Delete OrElse mstrEdit = "", "", mstrEdit.Remove(mstrEdit.Length - 1))
+                mblnSelAll = False
             Case Keys.Space
                 If fncCanEdit("check") Then RaiseEvent CellNotify(Me, New MCellNotifyEventArgs(CellNotifyEvents.CheckChanged))
             Case Else
                 Return False
         End Select
-        mblnSelAll = mblnSelAll AndAlso e.KeyData <> Keys.Back AndAlso e.KeyData <> Keys.F2
         Invalidate()
         Return True
     End Function
@@ -440,11 +348,10 @@ Public Class MultiRowSheet
     Protected Overrides Sub OnKeyPress(e As KeyPressEventArgs)
         MyBase.OnKeyPress(e)
         If e.Handled OrElse Not fncCanEdit("number") Then Return
-        Dim strText As String = If(mblnSelAll, "", mstrEditText)
-        Dim chrKey As Char = e.KeyChar
-        If (chrKey >= "0"c AndAlso chrKey <= "9"c) OrElse (chrKey = "-"c AndAlso strText = "") OrElse
-           (chrKey = "."c AndAlso Not strText.Contains(".")) Then
-            mstrEditText = strText & chrKey
+        Dim strText As String = If(mblnSelAll, "", mstrEdit)
+        If (e.KeyChar >= "0"c AndAlso e.KeyChar <= "9"c) OrElse (e.KeyChar = "-"c AndAlso strText = "") OrElse
+           (e.KeyChar = "."c AndAlso Not strText.Contains(".")) Then
+            mstrEdit = strText & e.KeyChar
             mblnSelAll = False
             Invalidate()
         End If
@@ -452,27 +359,25 @@ Public Class MultiRowSheet
     End Sub
 
     Private Function fncCanEdit(strType As String) As Boolean
-        Return menmEditType = EditType.MREdit AndAlso mintCurMRow >= 0 AndAlso
-               mobjTemplate.mlstCells(mintCurIdx).mstrType = strType
+        Return EditType = EditType.MREdit AndAlso mintCurMRow >= 0 AndAlso mlstCells(mintCurIdx).mstrType = strType
     End Function
 
-    '---- Mouse and focus ---------------------------------------------------------------------
+    ' A click selects the cell through LeaveCell; on a check cell it also notifies CheckChanged.
     Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
         MyBase.OnMouseDown(e)
-        If e.Button <> MouseButtons.Left OrElse mobjTemplate Is Nothing Then Return
+        If e.Button <> MouseButtons.Left OrElse mobjTpl Is Nothing Then Return
         If Not Focused Then Focus()
         Dim objHit As HitTestInfo = HitTest(e.X, e.Y)
         If objHit.Type <> DataGridViewHitTestType.Cell Then Return
-        Dim intMRow As Integer = objHit.RowIndex \ mobjTemplate.mintRows
-        Dim intIdx As Integer = mobjTemplate.fncIndexAt(objHit.ColumnIndex, objHit.RowIndex Mod mobjTemplate.mintRows)
+        Dim intMRow As Integer = objHit.RowIndex \ mobjTpl.mintRows
+        Dim intIdx As Integer = mobjTpl.fncIndexAt(objHit.ColumnIndex, objHit.RowIndex Mod mobjTpl.mintRows)
         If intIdx < 0 OrElse Not fncCanStop(intIdx, False) Then Return
-        If fncMove(MoveStatus.Empty, Function() If(intMRow < MaxMRows, fncPos(intMRow, intIdx), -1)) AndAlso
-           fncCanEdit("check") Then
+        If fncMove(MoveStatus.Empty, Function() If(intMRow < MaxMRows, fncPos(intMRow, intIdx), -1)) AndAlso fncCanEdit("check") Then
             RaiseEvent CellNotify(Me, New MCellNotifyEventArgs(CellNotifyEvents.CheckChanged))
         End If
     End Sub
 
-    ' Entering by keyboard with no current cell selects the first cell of multi-row 0.
+    ' Entered by keyboard with no current cell: the first cell of multi-row 0 becomes current.
     Protected Overrides Sub OnEnter(e As EventArgs)
         MyBase.OnEnter(e)
         If mintCurMRow >= 0 Then
@@ -482,10 +387,9 @@ Public Class MultiRowSheet
         End If
     End Sub
 
-    ' Focus leaving the sheet commits the edit without LeaveCell (the form uses Validated).
+    ' Focus leaving the sheet commits the edit, without LeaveCell (the form handles Validated).
     Protected Overrides Sub OnLeave(e As EventArgs)
         subCommit()
-        Invalidate()
         MyBase.OnLeave(e)
     End Sub
 
@@ -499,80 +403,62 @@ Public Class MultiRowSheet
         Invalidate()
     End Sub
 
-    '---- Painting ----------------------------------------------------------------------------
+    '---- Painting: every cell and header is drawn here ---------------------------------------
     Protected Overrides Sub OnCellPainting(e As DataGridViewCellPaintingEventArgs)
         MyBase.OnCellPainting(e)
-        If e.Handled OrElse mobjTemplate Is Nothing Then Return
+        If e.Handled OrElse mobjTpl Is Nothing Then Return
+        e.Handled = True
         Dim objG As Graphics = e.Graphics
         Dim rctCell As Rectangle = e.CellBounds
-        Dim intR As Integer = mobjTemplate.mintRows
+        Dim intR As Integer = mobjTpl.mintRows
         Dim intMRow As Integer = e.RowIndex \ intR
-        Dim intSub As Integer = e.RowIndex Mod intR
-        Dim blnLastSub As Boolean = e.RowIndex < 0 OrElse intSub = intR - 1
+        Dim intSub As Integer = If(e.RowIndex < 0, intR - 1, e.RowIndex Mod intR)
+        Dim strText As String = ""
+        Dim enmAlign As StringAlignment = StringAlignment.Center
+        Dim colFore As Color = ForeColor
+        Dim blnCur As Boolean = False
         If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then
             objG.FillRectangle(SystemBrushes.Control, rctCell)
-            If e.RowIndex < 0 AndAlso e.ColumnIndex >= 0 Then
+            If e.RowIndex >= 0 AndAlso intMRow < mlstRowCaps.Count Then strText = mlstRowCaps(intMRow)(intSub)
+            For intRow As Integer = 0 To If(e.RowIndex < 0 AndAlso e.ColumnIndex >= 0, intR - 1, -1)
                 Dim intH As Integer = rctCell.Height \ intR
-                For intRow As Integer = 0 To intR - 1
-                    subDrawText(objG, mstrHeadCaps(e.ColumnIndex, intRow), New Rectangle(rctCell.X, rctCell.Y + intRow * intH, rctCell.Width, intH), StringAlignment.Center, SystemColors.ControlText)
-                Next
-            ElseIf e.RowIndex >= 0 AndAlso intMRow < mlstRowCaps.Count Then
-                subDrawText(objG, mlstRowCaps(intMRow)(intSub), rctCell, StringAlignment.Center, SystemColors.ControlText)
-            End If
-            subDrawLines(objG, rctCell, SystemColors.ControlDark, blnLastSub, SystemColors.ControlDark)
-            e.Handled = True
-            Return
-        End If
-        Dim intIdx As Integer = mobjTemplate.fncIndexAt(e.ColumnIndex, intSub)
-        Dim blnCur As Boolean = intIdx >= 0 AndAlso intMRow = mintCurMRow AndAlso intIdx = mintCurIdx AndAlso (Focused OrElse KeepHighlighted)
-        Dim colBack As Color = If(AlternateMRowColor, mcolPattern(intMRow Mod mcolPattern.Length), mcolPattern(0))
-        Using objBrush As New SolidBrush(If(blnCur, mcolCurrent, colBack))
-            objG.FillRectangle(objBrush, rctCell)
-        End Using
-        If intIdx >= 0 AndAlso intMRow < mlstValues.Count Then
-            Dim strType As String = mobjTemplate.mlstCells(intIdx).mstrType
-            Dim objValue As Object = mlstValues(intMRow)(intIdx)
-            If strType = "check" Then
-                Dim blnOn As Boolean = objValue IsNot Nothing AndAlso Val(objValue.ToString()) = 1
-                ControlPaint.DrawCheckBox(objG, rctCell.X + (rctCell.Width - 13) \ 2, rctCell.Y + (rctCell.Height - 13) \ 2, 13, 13,
-                                          If(blnOn, ButtonState.Checked Or ButtonState.Flat, ButtonState.Normal Or ButtonState.Flat))
-            Else
-                Dim enmAlign As StringAlignment = If(strType.StartsWith("num"), StringAlignment.Far, StringAlignment.Near)
-                Dim strText As String = If(blnCur, mstrEditText, fncText(intIdx, objValue))
-                Dim rctText As New Rectangle(rctCell.X + 3, rctCell.Y, rctCell.Width - 7, rctCell.Height)
-                Dim colFore As Color = ForeColor
-                If blnCur AndAlso Focused AndAlso menmEditType = EditType.MREdit Then
-                    Dim intW As Integer = CInt(objG.MeasureString(strText, Font, rctText.Width, StringFormat.GenericTypographic).Width)
-                    Dim intX As Integer = If(enmAlign = StringAlignment.Far, rctText.Right - intW, rctText.X)
-                    If mblnSelAll AndAlso strText <> "" Then
-                        objG.FillRectangle(SystemBrushes.Highlight, intX - 1, rctCell.Y + 3, intW + 2, rctCell.Height - 6)
+                subDrawText(objG, mstrHeadCaps(e.ColumnIndex, intRow), New Rectangle(rctCell.X, rctCell.Y + intRow * intH, rctCell.Width, intH), enmAlign, colFore)
+            Next
+        Else
+            Dim intIdx As Integer = mobjTpl.fncIndexAt(e.ColumnIndex, intSub)
+            Dim blnIsCur As Boolean = intIdx >= 0 AndAlso intMRow = mintCurMRow AndAlso intIdx = mintCurIdx
+            Dim colPattern() As Color = If(MRowColorPattern IsNot Nothing AndAlso MRowColorPattern.Length > 0, MRowColorPattern, {Color.White})
+            blnCur = blnIsCur AndAlso (Focused OrElse KeepHighlighted)
+            Using objBrush As New SolidBrush(If(blnCur, Color.FromArgb(255, 255, 170), colPattern(If(AlternateMRowColor, intMRow Mod colPattern.Length, 0))))
+                objG.FillRectangle(objBrush, rctCell)
+            End Using
+            If intIdx >= 0 AndAlso intMRow < mlstValues.Count Then
+                Dim strType As String = mlstCells(intIdx).mstrType
+                Dim objValue As Object = mlstValues(intMRow)(intIdx)
+                If strType = "check" Then
+                    Dim enmState As ButtonState = If(Val(If(objValue, "").ToString()) = 1, ButtonState.Checked, ButtonState.Normal)
+                    ControlPaint.DrawCheckBox(objG, rctCell.X + (rctCell.Width - 13) \ 2, rctCell.Y + (rctCell.Height - 13) \ 2, 13, 13, enmState Or ButtonState.Flat)
+                Else
+                    strText = If(blnIsCur, mstrEdit, fncText(mlstCells(intIdx), objValue))
+                    enmAlign = If(strType.StartsWith("num"), StringAlignment.Far, StringAlignment.Near)
+                    If blnCur AndAlso Focused AndAlso mblnSelAll AndAlso strText <> "" AndAlso EditType = EditType.MREdit Then
+                        objG.FillRectangle(SystemBrushes.Highlight, rctCell.X + 2, rctCell.Y + 3, rctCell.Width - 6, rctCell.Height - 6)
                         colFore = SystemColors.HighlightText
-                    Else
-                        objG.DrawLine(Pens.Black, intX + intW + 1, rctCell.Y + 3, intX + intW + 1, rctCell.Bottom - 4)
                     End If
                 End If
-                subDrawText(objG, strText, rctText, enmAlign, colFore)
             End If
         End If
-        subDrawLines(objG, rctCell, Color.Silver, blnLastSub, Color.Gray)
+        subDrawText(objG, If(strText, ""), New Rectangle(rctCell.X + 3, rctCell.Y, rctCell.Width - 7, rctCell.Height), enmAlign, colFore)
+        objG.DrawLine(SystemPens.ControlDark, rctCell.Right - 1, rctCell.Y, rctCell.Right - 1, rctCell.Bottom - 1)
+        objG.DrawLine(If(intSub = intR - 1, SystemPens.ControlDarkDark, SystemPens.ControlLight), rctCell.X, rctCell.Bottom - 1, rctCell.Right - 1, rctCell.Bottom - 1)
         If blnCur Then objG.DrawRectangle(Pens.Black, rctCell.X, rctCell.Y, rctCell.Width - 2, rctCell.Height - 2)
-        e.Handled = True
     End Sub
 
     Private Sub subDrawText(objG As Graphics, strText As String, rctText As Rectangle, enmAlign As StringAlignment, colFore As Color)
-        Using objFormat As New StringFormat(StringFormat.GenericTypographic) With {
-                .Alignment = enmAlign, .LineAlignment = StringAlignment.Center,
-                .FormatFlags = StringFormatFlags.NoWrap Or StringFormatFlags.MeasureTrailingSpaces},
+        Using objFormat As New StringFormat(StringFormat.GenericTypographic) With {.Alignment = enmAlign,
+                  .LineAlignment = StringAlignment.Center, .FormatFlags = StringFormatFlags.NoWrap},
               objBrush As New SolidBrush(colFore)
             objG.DrawString(strText, Font, objBrush, rctText, objFormat)
-        End Using
-    End Sub
-
-    ' Right edge, and bottom edge (darker under the last template row of a multi-row).
-    Private Sub subDrawLines(objG As Graphics, rctCell As Rectangle, colLine As Color, blnLastSub As Boolean, colLast As Color)
-        Using objPen As New Pen(colLine), objLast As New Pen(If(blnLastSub, colLast, colLine))
-            objG.DrawLine(objPen, rctCell.Right - 1, rctCell.Y, rctCell.Right - 1, rctCell.Bottom - 1)
-            objG.DrawLine(objLast, rctCell.X, rctCell.Bottom - 1, rctCell.Right - 1, rctCell.Bottom - 1)
         End Using
     End Sub
 End Class

@@ -1,6 +1,5 @@
 ' Stand-in for GrapeCity.Win.ElTabelle's MultiRowSheet, built on the framework's DataGridView.
-' This file: the enums, event argument classes and small helper objects the form reaches through
-' the sheet (cells, row/column headers, footers, shortcuts). Only what frmMT0402 uses is here.
+' This file: enums, event arguments, and the cell, header and shortcut objects of the sheet.
 
 '---- Enums -----------------------------------------------------------------------------------
 Public Enum EditType
@@ -67,8 +66,7 @@ End Class
 '---- Cell: sheet(mrow, key) and ActiveCell ---------------------------------------------------
 Public Class Cell
     Private ReadOnly mobjSheet As MultiRowSheet
-    Private ReadOnly mintMRow As Integer
-    Private ReadOnly mintIdx As Integer
+    Private ReadOnly mintMRow, mintIdx As Integer
 
     Friend Sub New(objSheet As MultiRowSheet, intMRow As Integer, intIdx As Integer)
         mobjSheet = objSheet
@@ -76,7 +74,7 @@ Public Class Cell
         mintIdx = intIdx
     End Sub
 
-    ' Committed value: Decimal for number cells, Nothing when empty.
+    ' Decimal in number cells; Nothing when empty.
     Public Property Value As Object
         Get
             Return mobjSheet.fncGetValue(mintMRow, mintIdx)
@@ -86,7 +84,6 @@ Public Class Cell
         End Set
     End Property
 
-    ' Shown text; for the current cell the text being edited.
     Public Property Text As String
         Get
             Return mobjSheet.fncGetText(mintMRow, mintIdx)
@@ -97,7 +94,7 @@ Public Class Cell
     End Property
 End Class
 
-'---- Row headers: RowHeaders(mrow, col, row).Caption -----------------------------------------
+'---- Headers and footers ---------------------------------------------------------------------
 Public Class RowHeaderCollection
     Private ReadOnly mobjSheet As MultiRowSheet
 
@@ -105,66 +102,41 @@ Public Class RowHeaderCollection
         mobjSheet = objSheet
     End Sub
 
-    Default Public ReadOnly Property Item(intMRow As Integer, intCol As Integer, intRow As Integer) As RowHeaderCell
+    ' The row header has one column (intCol 0); one caption per template row.
+    Default Public ReadOnly Property Item(intMRow As Integer, intCol As Integer, intRow As Integer) As HeaderCell
         Get
             If intCol <> 0 Then Throw New ArgumentOutOfRangeException(NameOf(intCol))
-            mobjSheet.subCheckPosition(intMRow, intRow)
-            Return New RowHeaderCell(mobjSheet, intMRow, intRow)
+            Dim strCaps() As String = mobjSheet.mlstRowCaps(intMRow)
+            Return New HeaderCell(mobjSheet, Function() strCaps(intRow), Sub(strText) strCaps(intRow) = strText,
+                                  New Size(mobjSheet.RowHeadersWidth, mobjSheet.RowTemplate.Height))
         End Get
     End Property
 
-    ' The row header has one column; its width in pixels.
     Public Function GetColumnWidth(intCol As Integer) As Integer
-        If intCol <> 0 Then Throw New ArgumentOutOfRangeException(NameOf(intCol))
         Return mobjSheet.RowHeadersWidth
     End Function
 
-    ' Fixed header multi-rows: only 0 (none) is supported.
-    Public Property MaxMHeaders As Integer
+    Public Property MaxMHeaders As Integer          ' fixed header multi-rows: only 0 (none)
         Get
             Return 0
         End Get
         Set(value As Integer)
-            If value <> 0 Then Throw New NotSupportedException("MaxMHeaders other than 0")
-        End Set
-    End Property
-End Class
-
-Public Class RowHeaderCell
-    Private ReadOnly mobjSheet As MultiRowSheet
-    Private ReadOnly mintMRow As Integer
-    Private ReadOnly mintRow As Integer
-
-    Friend Sub New(objSheet As MultiRowSheet, intMRow As Integer, intRow As Integer)
-        mobjSheet = objSheet
-        mintMRow = intMRow
-        mintRow = intRow
-    End Sub
-
-    Public Property Caption As String
-        Get
-            Return mobjSheet.mlstRowCaps(mintMRow)(mintRow)
-        End Get
-        Set(value As String)
-            mobjSheet.mlstRowCaps(mintMRow)(mintRow) = value
-            mobjSheet.Invalidate()
+            If value <> 0 Then Throw New NotSupportedException("MaxMHeaders <> 0")
         End Set
     End Property
 End Class
 
 Public Class RowFooterCollection
-    ' Footer multi-rows: only 0 (none) is supported.
-    Public Property MaxMFooters As Integer
+    Public Property MaxMFooters As Integer          ' footer multi-rows: only 0 (none)
         Get
             Return 0
         End Get
         Set(value As Integer)
-            If value <> 0 Then Throw New NotSupportedException("MaxMFooters other than 0")
+            If value <> 0 Then Throw New NotSupportedException("MaxMFooters <> 0")
         End Set
     End Property
 End Class
 
-'---- Column headers: ColumnHeaders(col, row).Caption/.Value/.Size -----------------------------
 Public Class ColumnHeaderCollection
     Private ReadOnly mobjSheet As MultiRowSheet
 
@@ -172,35 +144,38 @@ Public Class ColumnHeaderCollection
         mobjSheet = objSheet
     End Sub
 
-    Default Public ReadOnly Property Item(intCol As Integer, intRow As Integer) As ColumnHeaderCell
+    ' Header text of template position (col,row); Size: column width, one template row high.
+    Default Public ReadOnly Property Item(intCol As Integer, intRow As Integer) As HeaderCell
         Get
             Dim strCaps(,) As String = mobjSheet.mstrHeadCaps
-            If strCaps Is Nothing OrElse intCol < 0 OrElse intRow < 0 OrElse
-               intCol > strCaps.GetUpperBound(0) OrElse intRow > strCaps.GetUpperBound(1) Then
-                Throw New ArgumentOutOfRangeException("(" & intCol & "," & intRow & ")")
-            End If
-            Return New ColumnHeaderCell(mobjSheet, intCol, intRow)
+            Return New HeaderCell(mobjSheet, Function() strCaps(intCol, intRow), Sub(strText) strCaps(intCol, intRow) = strText,
+                                  New Size(mobjSheet.Columns(intCol).Width, mobjSheet.RowTemplate.Height))
         End Get
     End Property
 End Class
 
-Public Class ColumnHeaderCell
+Public Class HeaderCell
     Private ReadOnly mobjSheet As MultiRowSheet
-    Private ReadOnly mintCol As Integer
-    Private ReadOnly mintRow As Integer
+    Private ReadOnly mfncGet As Func(Of String)
+    Private ReadOnly msubSet As Action(Of String)
 
-    Friend Sub New(objSheet As MultiRowSheet, intCol As Integer, intRow As Integer)
+    Friend Sub New(objSheet As MultiRowSheet, fncGet As Func(Of String), subSet As Action(Of String), objSize As Size)
         mobjSheet = objSheet
-        mintCol = intCol
-        mintRow = intRow
+        mfncGet = fncGet
+        msubSet = subSet
+        fncGet()                                    ' checks the position
+        Size = objSize
     End Sub
 
+    Public ReadOnly Property Size As Size
+
+    ' Caption and Value are the same header text.
     Public Property Caption As String
         Get
-            Return mobjSheet.mstrHeadCaps(mintCol, mintRow)
+            Return If(mfncGet(), "")
         End Get
         Set(value As String)
-            mobjSheet.mstrHeadCaps(mintCol, mintRow) = If(value, "")
+            msubSet(If(value, ""))
             mobjSheet.Invalidate()
         End Set
     End Property
@@ -210,20 +185,12 @@ Public Class ColumnHeaderCell
             Return Caption
         End Get
         Set(value As Object)
-            Caption = If(value Is Nothing, "", value.ToString())
+            Caption = If(value, "").ToString()
         End Set
-    End Property
-
-    ' Width of the template column; height of one template row of the header.
-    Public ReadOnly Property Size As Size
-        Get
-            Return New Size(mobjSheet.Columns(mintCol).Width,
-                            mobjSheet.ColumnHeadersHeight \ (mobjSheet.mstrHeadCaps.GetUpperBound(1) + 1))
-        End Get
     End Property
 End Class
 
-'---- Shortcuts: key -> key actions (-1 = no action) ------------------------------------------
+'---- Shortcuts: key -> key actions (an action of -1 does nothing) ----------------------------
 Public Class ShortcutCollection
     Private ReadOnly mdicKeys As New Dictionary(Of Keys, MKeyAction())
 

@@ -1,13 +1,11 @@
 ' Stand-in for GrapeCity.Win.ElTabelle's MultiRowSheet, built on the framework's DataGridView.
-' This file: the template of one multi-row. TemplateData is read from the form's .resx as plain
-' text through a TypeConverter, one cell per line, in tab order:
-'     key,col,row,type,width,caption[,notab]
-' type is number (editable number), label (text display), numlabel (number display) or check.
-' Labels cannot be entered; notab cells are entered by mouse only.
+' This file: the multi-row template. TemplateData comes from the form's .resx as text read through
+' a TypeConverter, one cell per line in tab order:  key,col,row,type,width,caption[,notab]
+' type: number (editable, default "0"), label, numlabel (number display) or check. Labels cannot
+' be entered; notab cells are entered by mouse only.
 Imports System.ComponentModel
 Imports System.Globalization
 
-'---- TemplateData: the designer's Data value -------------------------------------------------
 <TypeConverter(GetType(TemplateDataConverter))>
 Public Class TemplateData
     Friend ReadOnly mobjTemplate As Template
@@ -16,26 +14,14 @@ Public Class TemplateData
         Dim lstCells As New List(Of TemplateCell)
         For Each strLine As String In strText.Split(New String() {vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
             If strLine.Trim() = "" Then Continue For
-            Dim strParts() As String = strLine.Split(","c)
-            If strParts.Length < 6 Then Throw New FormatException("TemplateData line: " & strLine)
-            Dim objCell As New TemplateCell With {
-                .mstrKey = strParts(0).Trim(),
+            Dim strParts() As String = (strLine & ",,,,,,").Split(","c)
+            Dim objCell As New TemplateCell With {.mstrKey = strParts(0).Trim(),
                 .mintCol = Integer.Parse(strParts(1), CultureInfo.InvariantCulture),
                 .mintRow = Integer.Parse(strParts(2), CultureInfo.InvariantCulture),
-                .mstrType = strParts(3).Trim().ToLowerInvariant(),
-                .mintWidth = If(strParts(4).Trim() = "", 0, Integer.Parse(strParts(4), CultureInfo.InvariantCulture)),
-                .mstrCaption = strParts(5).Trim(),
-                .mblnTabStop = Not (strParts.Length > 6 AndAlso strParts(6).Trim() = "notab")}
-            Select Case objCell.mstrType
-                Case "number"
-                    objCell.CanActivate = True
-                    objCell.Text = "0"
-                Case "check"
-                    objCell.CanActivate = True
-                Case "label", "numlabel"
-                Case Else
-                    Throw New FormatException("TemplateData cell type: " & objCell.mstrType)
-            End Select
+                .mstrType = strParts(3).Trim(), .mintWidth = CInt(Val(strParts(4))), .mstrCaption = strParts(5).Trim(),
+                .mblnTabStop = strParts(6).Trim() <> "notab", .CanActivate = strParts(3).Trim() = "number" OrElse strParts(3).Trim() = "check"}
+            If Array.IndexOf({"number", "label", "numlabel", "check"}, objCell.mstrType) < 0 Then Throw New FormatException("TemplateData: " & strLine)
+            If objCell.mstrType = "number" Then objCell.Text = "0"
             lstCells.Add(objCell)
         Next
         mobjTemplate = New Template(lstCells)
@@ -58,8 +44,7 @@ End Class
 '---- Template: Cells(col, row) ---------------------------------------------------------------
 Public Class Template
     Friend ReadOnly mlstCells As List(Of TemplateCell)
-    Friend ReadOnly mintCols As Integer
-    Friend ReadOnly mintRows As Integer
+    Friend ReadOnly mintCols, mintRows As Integer
 
     Friend Sub New(lstCells As List(Of TemplateCell))
         mlstCells = lstCells
@@ -77,19 +62,12 @@ Public Class Template
         End Get
     End Property
 
-    ' Index of the cell at template position (col,row); -1 when there is none.
+    ' Index of the cell at (col,row); -1 when there is none.
     Friend Function fncIndexAt(intCol As Integer, intRow As Integer) As Integer
-        For intIdx As Integer = 0 To mlstCells.Count - 1
-            If mlstCells(intIdx).mintCol = intCol AndAlso mlstCells(intIdx).mintRow = intRow Then Return intIdx
-        Next
-        Return -1
+        Return mlstCells.FindIndex(Function(objCell) objCell.mintCol = intCol AndAlso objCell.mintRow = intRow)
     End Function
 
-    Friend Function fncIndexOf(strKey As String) As Integer
-        Return mlstCells.FindIndex(Function(objCell) objCell.mstrKey = strKey)
-    End Function
-
-    Friend Function fncColumnWidth(intCol As Integer) As Integer
+    Friend Function fncWidth(intCol As Integer) As Integer
         Dim intWidth As Integer = 0
         For Each objCell As TemplateCell In mlstCells
             If objCell.mintCol = intCol Then intWidth = Math.Max(intWidth, objCell.mintWidth)
@@ -103,12 +81,8 @@ Public Class Template
 End Class
 
 Public Class TemplateCell
-    Friend mstrKey As String
-    Friend mintCol As Integer
-    Friend mintRow As Integer
-    Friend mstrType As String
-    Friend mintWidth As Integer
-    Friend mstrCaption As String
+    Friend mstrKey, mstrType, mstrCaption As String
+    Friend mintCol, mintRow, mintWidth As Integer
     Friend mblnTabStop As Boolean
 
     ' False: the cell cannot become the current cell.
