@@ -69,6 +69,16 @@ Public Module modTestHelper
         Return dtb
     End Function
 
+    ''' <summary>A stored slip of store 1 dated today: lines 10 → 20, 2 × 100 (cost 60).</summary>
+    Public Sub subInsertSlip(ByVal intDENP As Integer, ByVal intLines As Integer, Optional ByVal intDENPR As Integer = 1, _
+                             Optional ByVal intSEQ As Integer = 1, Optional ByVal intDELDATE As Integer = 0)
+        Dim strToday As String = Format(Today, "yyyyMMdd")
+        fncExec("INSERT INTO IDOTZ (KAISYA, S_DATE, TENPO, KUBN, ATEN, DDATE, DENP, SEQ, GYO, BUMON, ABUMON, KOSU," & _
+                " UKIN, UKEI, DKIN, DKEI, TANTO, DENPR, DELDATE) SELECT 1, " & strToday & ", 1, 3, 1, " & strToday & ", " & _
+                intDENP & ", " & intSEQ & ", G, 10, 20, 2, 100, 200, 60, 120, 1, " & intDENPR & ", " & intDELDATE & _
+                " FROM generate_series(1, " & intLines & ") G")
+    End Sub
+
     '------------------------------------------------------------------
     ' The form, started and shown as the program does (Load, Shown).
     '------------------------------------------------------------------

@@ -108,13 +108,13 @@ Public Class MultiRowSheet
                     mlstRowCaps.Add(New String(intR - 1) {})
                 Next
                 Rows.Add((value - intOld) * intR)
-                RaiseEvent MRowInserted(Me, New MRowInsertedEventArgs(intOld, value - intOld))
+                RaiseEvent MRowInserted(Me, New MRowInsertedEventArgs())
             End If
             Invalidate()
         End Set
     End Property
 
-    '---- Cells -------------------------------------------------------------------------------
+    '---- Cells ----
     Default Public Overloads ReadOnly Property Item(intMRow As Integer, strKey As String) As Cell
         Get
             If intMRow < 0 OrElse intMRow >= MaxMRows Then Throw New ArgumentOutOfRangeException(NameOf(intMRow))
@@ -203,7 +203,7 @@ Public Class MultiRowSheet
         Return objValue.ToString()
     End Function
 
-    '---- Moves -------------------------------------------------------------------------------
+    '---- Moves ----
     Private Function fncPos(intMRow As Integer, intIdx As Integer) As Integer
         Return intMRow * mlstCells.Count + intIdx
     End Function
@@ -299,7 +299,7 @@ Public Class MultiRowSheet
         End Select
     End Sub
 
-    '---- Keyboard, mouse, focus --------------------------------------------------------------
+    '---- Keyboard, mouse, focus ----
     ' All keys but Alt combinations go to OnKeyDown, so the KeyDown event sees them first.
     Protected Overrides Function IsInputKey(keyData As Keys) As Boolean
         Return (keyData And Keys.Alt) <> Keys.Alt OrElse MyBase.IsInputKey(keyData)
@@ -403,7 +403,7 @@ Public Class MultiRowSheet
         Invalidate()
     End Sub
 
-    '---- Painting: every cell and header is drawn here ---------------------------------------
+    '---- Painting: every cell and header is drawn here ----
     Protected Overrides Sub OnCellPainting(e As DataGridViewCellPaintingEventArgs)
         MyBase.OnCellPainting(e)
         If e.Handled OrElse mobjTpl Is Nothing Then Return
@@ -427,7 +427,7 @@ Public Class MultiRowSheet
         Else
             Dim intIdx As Integer = mobjTpl.fncIndexAt(e.ColumnIndex, intSub)
             Dim blnIsCur As Boolean = intIdx >= 0 AndAlso intMRow = mintCurMRow AndAlso intIdx = mintCurIdx
-            Dim colPattern() As Color = If(MRowColorPattern IsNot Nothing AndAlso MRowColorPattern.Length > 0, MRowColorPattern, {Color.White})
+            Dim colPattern() As Color = If(MRowColorPattern, {Color.White})
             blnCur = blnIsCur AndAlso (Focused OrElse KeepHighlighted)
             Using objBrush As New SolidBrush(If(blnCur, Color.FromArgb(255, 255, 170), colPattern(If(AlternateMRowColor, intMRow Mod colPattern.Length, 0))))
                 objG.FillRectangle(objBrush, rctCell)

@@ -1,7 +1,7 @@
 ' Stand-in for GrapeCity.Win.ElTabelle's MultiRowSheet, built on the framework's DataGridView.
 ' This file: enums, event arguments, and the cell, header and shortcut objects of the sheet.
 
-'---- Enums -----------------------------------------------------------------------------------
+'---- Enums ----
 Public Enum EditType
     MREdit
     [ReadOnly]
@@ -32,7 +32,7 @@ Public Enum CellNotifyEvents
     CheckChanged
 End Enum
 
-'---- Event arguments -------------------------------------------------------------------------
+'---- Event arguments ----
 Public Class MCellNotifyEventArgs
     Inherits EventArgs
     Public ReadOnly Property Name As CellNotifyEvents
@@ -55,15 +55,9 @@ End Class
 
 Public Class MRowInsertedEventArgs
     Inherits EventArgs
-    Public ReadOnly Property Index As Integer
-    Public ReadOnly Property Count As Integer
-    Friend Sub New(intIndex As Integer, intCount As Integer)
-        Index = intIndex
-        Count = intCount
-    End Sub
 End Class
 
-'---- Cell: sheet(mrow, key) and ActiveCell ---------------------------------------------------
+'---- Cell: sheet(mrow, key) and ActiveCell ----
 Public Class Cell
     Private ReadOnly mobjSheet As MultiRowSheet
     Private ReadOnly mintMRow, mintIdx As Integer
@@ -94,7 +88,7 @@ Public Class Cell
     End Property
 End Class
 
-'---- Headers and footers ---------------------------------------------------------------------
+'---- Headers and footers ----
 Public Class RowHeaderCollection
     Private ReadOnly mobjSheet As MultiRowSheet
 

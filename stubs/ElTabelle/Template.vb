@@ -41,7 +41,7 @@ Public Class TemplateDataConverter
     End Function
 End Class
 
-'---- Template: Cells(col, row) ---------------------------------------------------------------
+'---- Template: Cells(col, row) ----
 Public Class Template
     Friend ReadOnly mlstCells As List(Of TemplateCell)
     Friend ReadOnly mintCols, mintRows As Integer
