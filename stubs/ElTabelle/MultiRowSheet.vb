@@ -16,7 +16,7 @@ Public Class MultiRowSheet
     Private mobjTpl As Template
     Private mlstCells As List(Of TemplateCell)   ' cells of mobjTpl
     Friend mstrHeadCaps(,) As String
-    Private ReadOnly mlstValues As New List(Of Object())
+    Friend ReadOnly mlstValues As New List(Of Object())
     Friend ReadOnly mlstRowCaps As New List(Of String())
     Private mintCurMRow As Integer = -1          ' current cell: multi-row and template cell index
     Private mintCurIdx As Integer = -1
@@ -49,7 +49,7 @@ Public Class MultiRowSheet
         RowTemplate.Height = 21
     End Sub
 
-    '---- Template and multi-rows -------------------------------------------------------------
+    '---- Template and multi-rows ----
     Public Property Data As TemplateData
         Get
             Return mobjData
@@ -117,7 +117,6 @@ Public Class MultiRowSheet
     '---- Cells ----
     Default Public Overloads ReadOnly Property Item(intMRow As Integer, strKey As String) As Cell
         Get
-            If intMRow < 0 OrElse intMRow >= MaxMRows Then Throw New ArgumentOutOfRangeException(NameOf(intMRow))
             Return New Cell(Me, intMRow, fncKeyIndex(strKey))
         End Get
     End Property
@@ -160,10 +159,6 @@ Public Class MultiRowSheet
         Dim intIdx As Integer = mlstCells.FindIndex(Function(objCell) objCell.mstrKey = strKey)
         If intIdx < 0 Then Throw New ArgumentException("No cell with key " & strKey)
         Return intIdx
-    End Function
-
-    Friend Function fncGetValue(intMRow As Integer, intIdx As Integer) As Object
-        Return mlstValues(intMRow)(intIdx)
     End Function
 
     ' Writing the current cell also replaces its edit text.
@@ -420,10 +415,12 @@ Public Class MultiRowSheet
         If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then
             objG.FillRectangle(SystemBrushes.Control, rctCell)
             If e.RowIndex >= 0 AndAlso intMRow < mlstRowCaps.Count Then strText = mlstRowCaps(intMRow)(intSub)
-            For intRow As Integer = 0 To If(e.RowIndex < 0 AndAlso e.ColumnIndex >= 0, intR - 1, -1)
+            If e.RowIndex < 0 AndAlso e.ColumnIndex >= 0 Then           ' column header: a caption per template row
                 Dim intH As Integer = rctCell.Height \ intR
-                subDrawText(objG, mstrHeadCaps(e.ColumnIndex, intRow), New Rectangle(rctCell.X, rctCell.Y + intRow * intH, rctCell.Width, intH), enmAlign, colFore)
-            Next
+                For intRow As Integer = 0 To intR - 1
+                    subDrawText(objG, mstrHeadCaps(e.ColumnIndex, intRow), New Rectangle(rctCell.X, rctCell.Y + intRow * intH, rctCell.Width, intH), enmAlign, colFore)
+                Next
+            End If
         Else
             Dim intIdx As Integer = mobjTpl.fncIndexAt(e.ColumnIndex, intSub)
             Dim blnIsCur As Boolean = intIdx >= 0 AndAlso intMRow = mintCurMRow AndAlso intIdx = mintCurIdx

@@ -71,7 +71,7 @@ Public Class Cell
     ' Decimal in number cells; Nothing when empty.
     Public Property Value As Object
         Get
-            Return mobjSheet.fncGetValue(mintMRow, mintIdx)
+            Return mobjSheet.mlstValues(mintMRow)(mintIdx)
         End Get
         Set(value As Object)
             mobjSheet.subSetValue(mintMRow, mintIdx, value)
@@ -184,7 +184,7 @@ Public Class HeaderCell
     End Property
 End Class
 
-'---- Shortcuts: key -> key actions (an action of -1 does nothing) ----------------------------
+'---- Shortcuts: key -> key actions (an action of -1 does nothing) ----
 Public Class ShortcutCollection
     Private ReadOnly mdicKeys As New Dictionary(Of Keys, MKeyAction())
 
