@@ -9,6 +9,7 @@ Public Module modTestHelper
     Private mqueAnswers As New Queue(Of Action(Of Form))
     Private WithEvents mtmrDialog As New Timer With {.Interval = 50}
     Private mstrLayoutXml As String
+    Private mlstAnswering As New List(Of Form)
 
     Public ReadOnly Property gstrBinPath As String
         Get
@@ -99,6 +100,15 @@ Public Module modTestHelper
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Types characters into the control with the focus (its KeyPress), then presses Enter.</summary>
+    Public Sub subTypeEnter(ByVal ctl As Control, ByVal strText As String)
+        Dim mthKeyPress = GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        For Each chr As Char In strText
+            mthKeyPress.Invoke(ctl, {New KeyPressEventArgs(chr)})
+        Next
+        subKey(ctl, Keys.Enter)
+    End Sub
+
     ''' <summary>Types a value into a field and leaves it (Validating, Validated) as Tab does.</summary>
     Public Sub subType(ByVal ctl As Control, ByVal strText As String)
         ctl.Focus()
@@ -126,12 +136,13 @@ Public Module modTestHelper
         For Each frm As Form In New ArrayList(Application.OpenForms)
             If frm.Visible AndAlso frm.Modal Then frmTop = frm
         Next
-        If frmTop Is Nothing Then Exit Sub
-        mtmrDialog.Stop()
+        ' An answer may open a nested dialog; the one being answered is left alone meanwhile.
+        If frmTop Is Nothing OrElse mlstAnswering.Contains(frmTop) Then Exit Sub
+        mlstAnswering.Add(frmTop)
         Try
             Dim strText As String = fncMessageText(frmTop)
-            If strText IsNot Nothing Then gstrMessages.Add(strText)
             If strText IsNot Nothing Then
+                gstrMessages.Add(strText)
                 frmTop.DialogResult = DialogResult.Yes
             ElseIf mqueAnswers.Count > 0 Then
                 mqueAnswers.Dequeue()(frmTop)
@@ -139,7 +150,7 @@ Public Module modTestHelper
                 frmTop.Close()
             End If
         Finally
-            mtmrDialog.Start()
+            mlstAnswering.Remove(frmTop)
         End Try
     End Sub
 End Module

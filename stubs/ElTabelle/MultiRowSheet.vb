@@ -210,10 +210,11 @@ Public Class MultiRowSheet
         If mintCurMRow >= 0 Then
             If intPos = fncPos(mintCurMRow, mintCurIdx) Then Return True
             Dim objArgs As New MLeaveCellEventArgs(If(mstrEdit <> mstrOrig, MoveStatus.Modified, enmStatus))
+            ' The edit is in the cell before LeaveCell: the form reads the cell's Value there.
+            subCommit()
             RaiseEvent LeaveCell(Me, objArgs)
             Invalidate()
             If objArgs.Cancel Then Return False
-            subCommit()
             intPos = fncTarget()
             If intPos < 0 Then Return False
         End If

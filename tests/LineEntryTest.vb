@@ -1,0 +1,49 @@
+'==========================================================================================
+'   Line entry in the grid mrsMEISAI: departments, totals, the delete tick, the tax price
+'==========================================================================================
+<TestFixture, Apartment(Threading.ApartmentState.STA)>
+Public Class LineEntryTest
+
+    ''' <summary>Enter on 伝票日付 starts line entry on the blank "*" row.</summary>
+    Public Shared Function fncStartLines(ByVal frm As frmMT0402) As GrapeCity.Win.ElTabelle.MultiRowSheet
+        subKey(frm.txtDDate, Keys.Enter)
+        Return frm.mrsMEISAI
+    End Function
+
+    <Test>
+    Public Sub 明細入力_部門名称と行計と合計を表示し削除チェックの行は合計から外す()
+        subReset()
+        Dim frm = fncStartForm()
+        Dim mrs = fncStartLines(frm)
+        Assert.AreEqual(1, mrs.MaxMRows)
+        Assert.AreEqual("*", mrs.RowHeaders(0, 0, 0).Caption)
+        Assert.AreEqual("BUMON", mrs.ActiveCellKey)
+
+        subTypeEnter(mrs, "10")
+        Assert.AreEqual("食品", mrs(0, "BUMON_NM").Value)
+        subTypeEnter(mrs, "10")                          ' the same department is refused
+        CollectionAssert.AreEqual({"振替元部門と同じです"}, gstrMessages)
+        Assert.AreEqual("ABUMON", mrs.ActiveCellKey)
+        mrs.ActiveCell.Text = ""
+        subTypeEnter(mrs, "20")
+        Assert.AreEqual("衣料", mrs(0, "ABUMON_NM").Value)
+        Assert.AreEqual(2, mrs.MaxMRows)
+        Assert.AreEqual("1", mrs.RowHeaders(0, 0, 0).Caption)
+        Assert.AreEqual("*", mrs.RowHeaders(1, 0, 0).Caption)
+        For Each strValue In {"3", "60", "100"}          ' 数量, 原単価, 売単価
+            subTypeEnter(mrs, strValue)
+        Next
+        Assert.AreEqual(300D, mrs(0, "UKEI").Value)
+        For Each strValue In {"30", "50", "2", "40", "150"}
+            subTypeEnter(mrs, strValue)
+        Next
+        Assert.AreEqual({"5", "260", "600"}, {frm.lblTkosu.Text, frm.lblTDkei.Text, frm.lblTUkei.Text})
+
+        subKey(mrs, Keys.Up)
+        mrs.ActiveCellKey = "chkDelete"
+        subKey(mrs, Keys.Space)
+        Assert.AreEqual(1, gudtMeisai(2).intchkDelete)
+        Assert.AreEqual({"3", "180", "300"}, {frm.lblTkosu.Text, frm.lblTDkei.Text, frm.lblTUkei.Text})
+        frm.Close()
+    End Sub
+End Class
