@@ -183,7 +183,7 @@ Public Module modMT0402
         Return CInt(fncCheck_CLng(strText))
     End Function
     Public Function fncCheck_CLng(ByVal strText As String) As Long
-        Dim strNum As String = Replace(strText & "", "/", "").Trim
+        Dim strNum As String = (strText & "").Replace("/", "").Trim
         If strNum = "" OrElse Not IsNumeric(strNum) Then Return 0
         Return CLng(strNum)
     End Function

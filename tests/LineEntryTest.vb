@@ -46,4 +46,14 @@ Public Class LineEntryTest
         Assert.AreEqual({"3", "180", "300"}, {frm.lblTkosu.Text, frm.lblTDkei.Text, frm.lblTUkei.Text})
         frm.Close()
     End Sub
+
+    <Test>
+    Public Sub 税込単価_端数処理は切捨て四捨五入切上げ()
+        subReset()
+        Dim frm = fncStartForm()
+        ' 雑貨 (30) 10 %: 5 → 5.5, 3 → 3.3
+        Assert.AreEqual({5D, 6D, 6D, 3D, 4D}, {fncGet税込額(5, 0, 30), fncGet税込額(5, 1, 30), fncGet税込額(5, 2, 30),
+                                               fncGet税込額(3, 1, 30), fncGet税込額(3, 2, 30)})
+        frm.Close()
+    End Sub
 End Class

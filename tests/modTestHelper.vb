@@ -10,6 +10,7 @@ Public Module modTestHelper
     Private WithEvents mtmrDialog As New Timer With {.Interval = 50}
     Private mstrLayoutXml As String
     Private mlstAnswering As New List(Of Form)
+    Private mintUnanswered As Integer
 
     Public ReadOnly Property gstrBinPath As String
         Get
@@ -133,24 +134,38 @@ Public Module modTestHelper
     End Function
     Private Sub mtmrDialog_Tick(sender As Object, e As EventArgs) Handles mtmrDialog.Tick
         Dim frmTop As Form = Nothing
+        ' An answer may open a nested dialog; the one being answered is left alone meanwhile, and
+        ' the settings screen gives way to the dialogs it opens. Mono raises a modal form's Shown
+        ' before its window exists: such a form is not touched yet.
         For Each frm As Form In New ArrayList(Application.OpenForms)
-            If frm.Visible AndAlso frm.Modal Then frmTop = frm
+            If frm.Visible AndAlso frm.Modal AndAlso frm.IsHandleCreated AndAlso Not mlstAnswering.Contains(frm) AndAlso _
+               (frmTop Is Nothing OrElse TypeOf frmTop Is frmMT0402_設定) Then frmTop = frm
         Next
-        ' An answer may open a nested dialog; the one being answered is left alone meanwhile.
-        If frmTop Is Nothing OrElse mlstAnswering.Contains(frmTop) Then Exit Sub
-        mlstAnswering.Add(frmTop)
-        Try
-            Dim strText As String = fncMessageText(frmTop)
-            If strText IsNot Nothing Then
-                gstrMessages.Add(strText)
-                frmTop.DialogResult = DialogResult.Yes
-            ElseIf mqueAnswers.Count > 0 Then
-                mqueAnswers.Dequeue()(frmTop)
-            Else
-                frmTop.Close()
-            End If
-        Finally
-            mlstAnswering.Remove(frmTop)
-        End Try
+        If frmTop Is Nothing Then Exit Sub
+        Dim strText As String = fncMessageText(frmTop)
+        If strText IsNot Nothing Then
+            gstrMessages.Add(strText)
+            frmTop.DialogResult = DialogResult.Yes
+        ElseIf mqueAnswers.Count > 0 Then
+            ' Run from the dialog's message loop, not inside Tick: Mono fires no Tick while one
+            ' runs, and the answer may open a message box that needs the next one.
+            Dim objAnswer = mqueAnswers.Dequeue()
+            Dim frmAnswer As Form = frmTop
+            mlstAnswering.Add(frmAnswer)
+            frmAnswer.BeginInvoke(New MethodInvoker(Sub()
+                                                        Try
+                                                            objAnswer(frmAnswer)
+                                                        Finally
+                                                            mlstAnswering.Remove(frmAnswer)
+                                                        End Try
+                                                    End Sub))
+        Else
+            ' A dialog with no answer is closed once it has stayed on top for a while: one
+            ' still running its Shown code shows up for a moment and goes on by itself.
+            mintUnanswered += 1
+            If mintUnanswered < 10 Then Exit Sub
+            frmTop.Close()
+        End If
+        mintUnanswered = 0
     End Sub
 End Module
