@@ -56,4 +56,16 @@ Public Class LineEntryTest
                                                fncGet税込額(3, 1, 30), fncGet税込額(3, 2, 30)})
         frm.Close()
     End Sub
+    <Test>
+    Public Sub 下代表示0_原単価は入力できず原価計は隠す()
+        subReset(Sub(x) x.Xml下代表示 = "0")
+        Dim frm = fncStartForm()
+        Dim mrs = fncStartLines(frm)
+        For Each strValue In {"10", "20", "3"}
+            subTypeEnter(mrs, strValue)
+        Next
+        Assert.AreEqual("UKIN", mrs.ActiveCellKey)
+        Assert.IsFalse(frm.lblTDkei.Visible)
+        frm.Close()
+    End Sub
 End Class

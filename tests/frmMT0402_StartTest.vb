@@ -83,6 +83,19 @@ Public Class frmMT0402_StartTest
         frm.Close()
     End Sub
 
+    <Test>
+    Public Sub 変更Pass_スーパーパスワード違いは新規のまま正しければ変更モード()
+        subReset(Sub(x) x.Xml伝票変更Pass = "1")
+        Dim frm = fncStartForm()
+        subAnswer(fncTypePassWord("1111"))
+        frm.CntFP.cntFkey_Down_Chk(7)
+        Assert.AreEqual(処理Mode.新規, genmMode)
+        subAnswer(fncTypePassWord("9999"))
+        frm.CntFP.cntFkey_Down_Chk(7)
+        Assert.AreEqual(処理Mode.変更, genmMode)
+        frm.Close()
+    End Sub
+
     '------------------------------------------------------------------
     ' Answers for the lookup and password dialogs
     '------------------------------------------------------------------

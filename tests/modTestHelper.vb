@@ -8,7 +8,6 @@ Public Module modTestHelper
     Public gstrMessages As New List(Of String)
     Private mqueAnswers As New Queue(Of Action(Of Form))
     Private WithEvents mtmrDialog As New Timer With {.Interval = 50}
-    Private mstrLayoutXml As String
     Private mlstAnswering As New List(Of Form)
     Private mintUnanswered As Integer
 
@@ -19,12 +18,11 @@ Public Module modTestHelper
     End Property
 
     '------------------------------------------------------------------
-    ' Empty slips, numbering from 1, the shipped layout and these common settings.
+    ' Empty slips, numbering from 1, the shipped layout (src/INI) and these common settings.
     '------------------------------------------------------------------
     Public Sub subReset(Optional ByVal objSet As Action(Of clsCommDB.mclsXml初期設定) = Nothing)
-        Dim strLayout As String = IO.Path.Combine(gstrBinPath, "INI", "MT0402_振替入力.xml")
-        If mstrLayoutXml Is Nothing Then mstrLayoutXml = IO.File.ReadAllText(strLayout)
-        IO.File.WriteAllText(strLayout, mstrLayoutXml)
+        IO.File.Copy(IO.Path.Combine(gstrBinPath, "..", "..", "..", "..", "src", "INI", "MT0402_振替入力.xml"),
+                     IO.Path.Combine(gstrBinPath, "INI", "MT0402_振替入力.xml"), True)
 
         Dim objCommDB As New clsCommDB.mclsCommDB
         With objCommDB.Xml初期設定
