@@ -1,7 +1,3 @@
-Imports System.IO
-Imports System.Xml.Serialization
-Imports Oracle.DataAccess.Client
-
 ''' <summary>
 ''' Common settings of the terminal (INI\共通設定.xml in the folder of clsCommDB.dll). Numbers are kept
 ''' as text, as in the file.

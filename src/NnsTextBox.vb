@@ -1,6 +1,3 @@
-Imports System.ComponentModel
-Imports System.Globalization
-
 Namespace NnsTextBox
 
     ''' <summary>

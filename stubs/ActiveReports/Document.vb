@@ -1,9 +1,6 @@
 ' Stands in for DataDynamics.ActiveReports.Document (the ActiveReports page document, not available
 ' here), written from its callers only: the pages of a run, the printer settings, and a printer
 ' stand-in that writes the pages as PNG files into the folder PRINT beside the program.
-
-Imports System.IO
-
 Namespace Document
 
     '---- Printer: the settings the report is laid out for

@@ -2,8 +2,6 @@
 ' Multi-row m, template cell (c,r) = grid column c, grid row m * (template rows) + r. The grid
 ' lays out, scrolls and hit-tests; values, current cell, editing and painting are the sheet's
 ' own: no editing control, so keys typed while editing reach KeyDown (works under Mono 6.8).
-Imports System.Globalization
-
 Public Class MultiRowSheet
     Inherits DataGridView
 

@@ -3,9 +3,6 @@
 ' a TypeConverter, one cell per line in tab order:  key,col,row,type,width,caption[,notab]
 ' type: number (editable, default "0"), label, numlabel (number display) or check. Labels cannot
 ' be entered; notab cells are entered by mouse only.
-Imports System.ComponentModel
-Imports System.Globalization
-
 <TypeConverter(GetType(TemplateDataConverter))>
 Public Class TemplateData
     Friend ReadOnly mobjTemplate As Template

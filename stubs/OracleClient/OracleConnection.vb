@@ -1,8 +1,5 @@
 ' Stands in for the Oracle data provider (Oracle.DataAccess.Client): the Oracle database can't be had
 ' here, so every statement is handed to the local PostgreSQL through Npgsql.
-Imports System.Data.Common
-Imports Npgsql
-
 ''' <summary>
 ''' Oracle style connection. The connection string "Data Source=host:port/database;User Id=u;Password=p"
 ''' is mapped to Npgsql's Host, Port, Database, Username and Password.

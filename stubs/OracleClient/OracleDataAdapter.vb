@@ -1,7 +1,5 @@
 ' Stands in for the Oracle data provider (Oracle.DataAccess.Client): the Oracle database can't be had
 ' here, so every statement is handed to the local PostgreSQL through Npgsql.
-Imports Npgsql
-
 ''' <summary>
 ''' Fills a DataTable from a SELECT. Column names come back upper case, as Oracle gives them.
 ''' </summary>

@@ -1,7 +1,5 @@
 ' Stands in for the Oracle data provider (Oracle.DataAccess.Client): the Oracle database can't be had
 ' here, so every statement is handed to the local PostgreSQL through Npgsql.
-Imports Npgsql
-
 ''' <summary>
 ''' A transaction begun by OracleConnection.BeginTransaction.
 ''' </summary>

@@ -1,7 +1,5 @@
 ' Stands in for the Oracle data provider (Oracle.DataAccess.Client): the Oracle database can't be had
 ' here, so every statement is handed to the local PostgreSQL through Npgsql.
-Imports System.Text.RegularExpressions
-
 ''' <summary>
 ''' The one translation every statement text passes before PostgreSQL: Oracle "(+)" outer joins in a
 ''' comma FROM list + WHERE become LEFT JOINs. Example:
