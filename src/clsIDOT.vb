@@ -211,7 +211,7 @@ Namespace clsIDOT
         '==========================================================================================
         Public Function FncIdotz_Update_DENPR(ByVal intKUBN1 As Integer, ByVal intKUBN2 As Integer) As Boolean
             Try
-                For Each row As DataRow In gdtbPrint.Rows
+                For Each row As DataRow In gdtbPrint.DefaultView.ToTable(True, "TENPO", "DDATE", "DENP").Rows   '伝票ごと
                     Dim cmd As New Oracle.DataAccess.Client.OracleCommand("UPDATE IDOTZ SET DENPR = 0, UPDDT = CURRENT_TIMESTAMP" & _
                                                  " WHERE KAISYA = :KAISYA AND KUBN IN (:KUBN1, :KUBN2) AND TENPO = :TENPO" & _
                                                  " AND DDATE = :DDATE AND DENP = :DENP AND DENPR = 1" & mstrLIVE, fncConnection())
