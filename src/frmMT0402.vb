@@ -549,6 +549,7 @@ Public Class frmMT0402
                     subFkey_Function()
                     subSetFocus_KeyControl()
                 End If
+                If objPass IsNot Nothing Then objPass.Dispose()
             Case F削除
                 '------------------------------------------------ 処理区分削除
                 Dim objPass As FrmPassWard.frmPassW = Nothing
@@ -563,6 +564,7 @@ Public Class frmMT0402
                     subFkey_Function()
                     subSetFocus_KeyControl()
                 End If
+                If objPass IsNot Nothing Then objPass.Dispose()
             Case F印刷
                 '------------------------------------------------ 印刷
                 Dim intKUBN As Integer = 3
@@ -648,6 +650,7 @@ Public Class frmMT0402
                     sub画面項目セット処理()
                     sub画面初期化(True)
                 End If
+                frm設定.Dispose()
                 frm設定 = Nothing
                 Me.CntFP.cntsubFP_Disp(F終了)
                 subSetFocus_KeyControl()

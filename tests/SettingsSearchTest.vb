@@ -9,19 +9,27 @@ Public Class SettingsSearchTest
         subReset()
         Dim frm = fncStartForm()
         Assert.IsTrue(frm.txtBiko.Visible)
-        subAnswer(frmMT0402_StartTest.fncTypePassWord("1111"))
+        ' The settings screen is disposed once Shift+F5 has returned: Mono's finalizer would
+        ' otherwise dispose it, and the forms it owns, on its own thread and end the program.
+        Dim frm設定 As frmMT0402_設定 = Nothing
+        subAnswer(Sub(f)
+                      frm設定 = Application.OpenForms.OfType(Of frmMT0402_設定)().Single()
+                      frmMT0402_StartTest.fncTypePassWord("1111")(f)
+                  End Sub)
         frm.CntFP.cntsubFP_Disp(2)
         frm.CntFP.cntFkey_Down_Chk(5)
         CollectionAssert.AreEqual({"パスワードが違います。処理を終了します。"}, gstrMessages)
+        Assert.IsTrue(frm設定.IsDisposed)
 
         subAnswer(frmMT0402_StartTest.fncTypePassWord("9999"),
                   Sub(f)
-                      Dim frm設定 = CType(f, frmMT0402_設定)
+                      frm設定 = CType(f, frmMT0402_設定)
                       frm設定.cboUse6.SelectedIndex = 1         ' 備考: しない
                       frm設定.CntFP.cntFkey_Down_Chk(12)
                   End Sub)
         frm.CntFP.cntsubFP_Disp(2)
         frm.CntFP.cntFkey_Down_Chk(5)
+        Assert.IsTrue(frm設定.IsDisposed)
         Assert.IsFalse(frm.txtBiko.Visible)
         StringAssert.Contains("<Xml備考>備  考 :,0000,", IO.File.ReadAllText(IO.Path.Combine(gstrBinPath, "INI", "MT0402_振替入力.xml")))
         frm.Close()
