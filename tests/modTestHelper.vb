@@ -27,7 +27,7 @@ Public Module modTestHelper
         Dim objCommDB As New clsCommDB.mclsCommDB
         With objCommDB.Xml初期設定
             .Xml会社 = "1" : .Xml会社名 = "株式会社サンプル商事" : .Xml店舗 = "1" : .Xml処理店舗 = "99999"
-            .Xml端末 = "1" : .Xml端末Level = "5" : .Xml担当者 = "1" : .Xml担当Level = "1"
+            .Xml端末 = "1" : .Xml端末Level = "1" : .Xml担当者 = "1" : .Xml担当Level = "1"
             .Xml伝票変更Pass = "0" : .Xml伝票削除Pass = "0" : .Xml下代表示 = "1" : .XmlSuperPassWord = "9999"
             .Xml実行chk = "0" : .Xml端数処理 = "0" : .XmlSYS_TYPE = "0"
             .XmlDataSource = C_TEST_DB : .XmlUserID = "mt0402" : .XmlPassWord = "mt0402"
