@@ -25,6 +25,23 @@ Public Class ControlsTest
     End Sub
 
     <Test>
+    Public Sub カレンダー_Homeで開き選んだ日を書式で入れEscは変えない()
+        subReset()
+        Dim frm = fncStartForm()
+        For Each keyChoose In {Keys.Enter, Keys.Escape}
+            subAnswer(Sub(f)
+                          Dim frmCal = CType(f, frmMCalender)
+                          frmCal.calDate.SetDate(If(keyChoose = Keys.Enter, #12/3/2026#, #12/9/2026#))
+                          subKey(frmCal.calDate, keyChoose)
+                      End Sub)
+            frm.txtSDate.Focus()
+            subKey(frm.txtSDate, Keys.Home)
+            Assert.AreEqual("2026/12/03", frm.txtSDate.Text)
+        Next
+        frm.Close()
+    End Sub
+
+    <Test>
     Public Sub Fキー_使えないキーは何もせずShift中は13から24になる()
         subReset()
         Dim frm = fncStartForm()

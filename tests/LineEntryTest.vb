@@ -48,6 +48,25 @@ Public Class LineEntryTest
     End Sub
 
     <Test>
+    Public Sub 部門一覧_振替元と振替先を一覧から選ぶと同じ行の数量へ進み数量ごと登録する()
+        subReset()
+        Dim frm = fncStartForm()
+        Dim mrs = fncStartLines(frm)
+        subAnswer(frmMT0402_StartTest.fncChooseRow(30), frmMT0402_StartTest.fncChooseRow(40))
+        subKey(mrs, Keys.Home)
+        Assert.AreEqual({"ABUMON", "雑貨"}, {mrs.ActiveCellKey, mrs(0, "BUMON_NM").Value})
+        subKey(mrs, Keys.Home)
+        Assert.AreEqual({"KOSU", "0", "非課税品"}, {mrs.ActiveCellKey, mrs.ActiveMRowIndex.ToString, mrs(0, "ABUMON_NM").Value})
+        For Each strValue In {"2", "100", "150"}
+            subTypeEnter(mrs, strValue)
+        Next
+        frm.CntFP.cntFkey_Down_Chk(12)
+        Dim row = fncQuery("SELECT * FROM IDOTZ").Rows(0)
+        Assert.AreEqual({30D, 40D, 2D, 100D, 150D}, {row("BUMON"), row("ABUMON"), row("KOSU"), row("DKIN"), row("UKIN")}.Select(Function(o) CDec(o)))
+        frm.Close()
+    End Sub
+
+    <Test>
     Public Sub 税込単価_端数処理は切捨て四捨五入切上げ()
         subReset()
         Dim frm = fncStartForm()

@@ -46,6 +46,19 @@ Public Class SlipTest
     End Sub
 
     <Test>
+    Public Sub 中止_新規で2行入力後のF3は明細と合計を消し予約した伝票番号を表示する()
+        subReset()
+        Dim frm = fncStartForm()
+        Dim mrs = LineEntryTest.fncStartLines(frm)
+        subTypeLine(mrs, "10", "20", "3", "60", "100")
+        subTypeLine(mrs, "30", "50", "2", "40", "150")
+        frm.CntFP.cntFkey_Down_Chk(3)
+        Assert.AreEqual(0, mrs.MaxMRows)
+        Assert.AreEqual({"0", "0", "0", "1"}, {frm.lblTkosu.Text, frm.lblTDkei.Text, frm.lblTUkei.Text, frm.txtDenp.Text})
+        frm.Close()
+    End Sub
+
+    <Test>
     Public Sub 変更_数量の変更を書き削除チェックの行を消す()
         subReset()
         subInsertSlip(7, 3)
