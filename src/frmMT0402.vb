@@ -1941,8 +1941,6 @@ Public Class frmMT0402
         ' table's row order.
         Me.txtOutTenpo.Text = gdtbTENPO.Rows(cboOutTenpo.SelectedIndex).Item("CD").ToString
         Me.lblOutTenpoNM.Text = gdtbTENPO.Rows(cboOutTenpo.SelectedIndex).Item("NM").ToString
-        Me.cboOutTenpo.Width -= Me.lblOutTenpoNM.Width
-        Call Me.txtTanto.Focus()
     End Sub
 
     Private Sub cboTanto_DropDown(sender As Object, e As EventArgs) Handles cboTanto.DropDown
@@ -1957,8 +1955,6 @@ Public Class frmMT0402
     Private Sub cboTanto_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles cboTanto.SelectionChangeCommitted
         Me.txtTanto.Text = gdtbTANTO.Rows(cboTanto.SelectedIndex).Item("CD").ToString
         Me.lblTantoNM.Text = gdtbTANTO.Rows(cboTanto.SelectedIndex).Item("NM").ToString
-        Me.cboTanto.Width -= Me.lblTantoNM.Width
-        Call Me.txtBiko.Focus()
     End Sub
     '==========================================================================================
     '   日付入力処理 FORM表示

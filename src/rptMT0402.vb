@@ -131,10 +131,9 @@ Public Class rptMT0402
         With Me
 
             '合計行の表示形式の制御
-            .txtTKOSU.Text = Format(CDec(.txtSumKOSU.Text) * -1, "#,###,###,##0")
-            ' Sums print with reversed sign: a sum of 1234 prints as -1,234, and zero prints as 0.
-            .txtTDKEI.Text = Format(CDec(.txtSumDKEI.Text) * -1, "#,###,###,##0")
-            .txtTUKEI.Text = Format(CDec(.txtSumUKEI.Text) * -1, "#,###,###,##0")
+            .txtTKOSU.Text = Format(CDec(.txtSumKOSU.Text), "#,###,###,##0")
+            .txtTDKEI.Text = Format(CDec(.txtSumDKEI.Text), "#,###,###,##0")
+            .txtTUKEI.Text = Format(CDec(.txtSumUKEI.Text), "#,###,###,##0")
 
         End With
 

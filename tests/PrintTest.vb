@@ -25,6 +25,16 @@ Public Class PrintTest
         Assert.AreEqual(intFiles + 3, IO.Directory.GetFiles(strPrint).Length)
         Assert.AreEqual(0L, fncQuery("SELECT COUNT(*) FROM IDOTZ WHERE DENPR = 1").Rows(0)(0))
 
+        ' The 16-line slip prints its page number and page count.
+        Dim rpt As New rptMT0402
+        rpt.DataSource = New DataView(gdtbPrint, "DENP = 101", "", DataViewRowState.CurrentRows).ToTable()
+        rpt.Run()
+        Assert.IsTrue(rpt.Sections("GroupHeader4").Controls("txtPageTotal").Visible)
+        Assert.IsTrue(rpt.Sections("GroupHeader4").Controls("txtPageNum").Visible)
+        ' Its totals row sums its lines.
+        Dim fncText = Function(strName As String) CType(rpt.Sections("GroupFooter4").Controls(strName), DataDynamics.ActiveReports.TextBox).Text
+        Assert.AreEqual({"32", "1,920", "3,200"}, {fncText("txtTKOSU"), fncText("txtTDKEI"), fncText("txtTUKEI")})
+
         frm.CntFP.cntFkey_Down_Chk(9)
         CollectionAssert.AreEqual({"印刷する伝票はありません。"}, gstrMessages)
         frm.Close()

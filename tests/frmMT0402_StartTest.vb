@@ -84,6 +84,35 @@ Public Class frmMT0402_StartTest
     End Sub
 
     <Test>
+    Public Sub コンボ_店舗と担当者を一覧から選ぶと名称を入れ幅は元に戻る()
+        subReset()
+        Dim frm = fncStartForm()
+        Dim intWidth As Integer = frm.cboOutTenpo.Width
+        subPick(frm.cboOutTenpo, 1)
+        Assert.AreEqual("2", frm.txtOutTenpo.Text)
+        Assert.AreEqual("駅前店", frm.lblOutTenpoNM.Text)
+        Assert.AreEqual(intWidth, frm.cboOutTenpo.Width)
+        Assert.AreSame(frm.txtTanto, frm.ActiveControl)
+        intWidth = frm.cboTanto.Width
+        subPick(frm.cboTanto, 1)
+        Assert.AreEqual("佐藤花子", frm.lblTantoNM.Text)
+        Assert.AreEqual(intWidth, frm.cboTanto.Width)
+        Assert.AreSame(frm.txtBiko, frm.ActiveControl)
+        frm.Close()
+    End Sub
+    ' A pick with the mouse, as the list does it: the list opens, the item is committed, then
+    ' the list hides itself.
+    Private Sub subPick(ByVal cbo As ComboBox, ByVal intIndex As Integer)
+        Dim flg = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        cbo.Focus()
+        cbo.DroppedDown = True
+        cbo.SelectedIndex = intIndex
+        Dim objList = GetType(ComboBox).GetField("listbox_ctrl", flg).GetValue(cbo)
+        GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", flg).Invoke(cbo, {EventArgs.Empty})
+        objList.GetType.GetMethod("HideWindow").Invoke(objList, Nothing)
+    End Sub
+
+    <Test>
     Public Sub 変更Pass_スーパーパスワード違いは新規のまま正しければ変更モード()
         subReset(Sub(x) x.Xml伝票変更Pass = "1")
         Dim frm = fncStartForm()
