@@ -293,7 +293,8 @@ Namespace clsIDOT
 
         ''' <summary>
         ''' Writes lines 1..mintM_udt_Max of mudtM that are not ticked (intchkDelete = 1), GYO 1.. in
-        ''' order, under mudtKey and intSEQ. Returns the number of lines written.
+        ''' order, under mudtKey and intSEQ; the slip's remark (line 1's MEMO) goes on the first line
+        ''' written. Returns the number of lines written.
         ''' </summary>
         Private Function fncInsertLines(ByVal trn As Oracle.DataAccess.Client.OracleTransaction, ByVal intSEQ As Integer) As Integer
             Dim strSQL As String = "INSERT INTO IDOTZ (" & String.Join(", ", mstrCOLS) & ") VALUES (:" & String.Join(", :", mstrCOLS) & ")"
@@ -312,7 +313,7 @@ Namespace clsIDOT
                         mudtKey.intATEN, mudtKey.intDDATE, mudtKey.intDENP, intSEQ, intGYO,
                         .intBUMON, .intABUMON, .decKOSU, .decDKIN, .decDKINS, .decDKEI, .decDKEIS, .decUKIN, .decUKINS, .decUKEI, .decUKEIS,
                         .intTAXKUBN, .intMKUBN, .intBGYO, mlngTANTO, .intSIIRE, .intMAKER, .lngJAN, .intITAK, .intFRKUBN, .intSKUBN, .intZKOSIN,
-                        .strMEMO, .intDENPR, 0, mintTNMTNO, If(mstrPGMID, "")}
+                        If(intGYO = 1, mudtM(1).strMEMO, .strMEMO), .intDENPR, 0, mintTNMTNO, If(mstrPGMID, "")}
                 End With
                 For intI = 0 To mstrCOLS.Length - 1
                     cmd.Parameters.Add(mstrCOLS(intI), objValues(intI))

@@ -2634,6 +2634,7 @@ Public Class frmMT0402
             .lblTantoNM.Text = fncGetNM_MyTable(gdtbTANTO, gudtMeisai(1).lngTANTO)
             .txtTanto.Text = gudtMeisai(1).lngTANTO.ToString
             .txtBiko.Text = gudtMeisai(1).strMEMO
+            .txtDDate.Text = Format(gobjIDOTZ.mudtKey.intDDATE, "0000/00/00")
             .chkPrint.Checked = gudtMeisai(1).intDENPR
         End With
         '-----------------------------------------------------

@@ -59,27 +59,29 @@ Public Class SlipTest
     End Sub
 
     <Test>
-    Public Sub 変更_数量の変更を書き削除チェックの行を消す()
+    Public Sub 変更_数量の変更を書き削除チェックの行を消し伝票日付と備考は残す()
         subReset()
         subInsertSlip(7, 3)
+        fncExec("UPDATE IDOTZ SET DDATE = 20201201, MEMO = CASE GYO WHEN 1 THEN '棚替え' END")
         Dim frm = fncStartForm()
         subReadSlip(frm, 7, "7")
         Dim mrs = frm.mrsMEISAI
         Assert.AreEqual(4, mrs.MaxMRows)
         Assert.AreEqual({"6", "360", "600"}, {frm.lblTkosu.Text, frm.lblTDkei.Text, frm.lblTUkei.Text})
 
-        mrs.ActiveCellKey = "KOSU"                      ' line 1
-        subTypeEnter(mrs, "5")
-        subKey(mrs, Keys.Down)                          ' line 2
-        mrs.ActiveCellKey = "chkDelete"
+        mrs.ActiveCellKey = "chkDelete"                 ' line 1
         subKey(mrs, Keys.Space)
+        subKey(mrs, Keys.Down)                          ' line 2
+        mrs.ActiveCellKey = "KOSU"
+        subTypeEnter(mrs, "5")
         Assert.AreEqual({"7", "420", "700"}, {frm.lblTkosu.Text, frm.lblTDkei.Text, frm.lblTUkei.Text})
         frm.CntFP.cntFkey_Down_Chk(12)
 
         Assert.AreEqual("伝票番号 :    7 を変更登録しました。", frm.CntFP.mcntFPstrMsg)
-        Dim dtb = fncQuery("SELECT GYO, KOSU, UKEI FROM IDOTZ ORDER BY GYO")
+        Dim dtb = fncQuery("SELECT GYO, KOSU, UKEI, DDATE, MEMO FROM IDOTZ ORDER BY GYO")
         Assert.AreEqual({5D, 500D, 2D, 200D}, {dtb.Rows(0)("KOSU"), dtb.Rows(0)("UKEI"), dtb.Rows(1)("KOSU"), dtb.Rows(1)("UKEI")}.Select(Function(o) CDec(o)))
         Assert.AreEqual(2, dtb.Rows.Count)
+        Assert.AreEqual({"20201201", "20201201", "棚替え"}, {dtb.Rows(0)("DDATE").ToString, dtb.Rows(1)("DDATE").ToString, dtb.Rows(0)("MEMO").ToString})
         frm.Close()
     End Sub
 
