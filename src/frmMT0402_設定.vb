@@ -1,11 +1,11 @@
 Public Class frmMT0402_設定
 
     '初期値表示用の配列
-    Private mrbn() As RadioButton = New RadioButton(8) {}
     ''' <summary>
     ''' The arrays have slots 0 to 8, but only 2 to 8 are filled. Slot i holds the controls numbered
     ''' i+1, for example mrbn(2) is rbn3.
     ''' </summary>
+    Private mrbn() As RadioButton = New RadioButton(8) {}
     Private mcboUse() As ComboBox = New ComboBox(8) {}
     Private mcboInit() As ComboBox = New ComboBox(8) {}
     Private mtxtValue() As TextBox = New TextBox(8) {}
@@ -74,13 +74,13 @@ Public Class frmMT0402_設定
         CntFP.mcntFPintF_FUNC(0) = True
 
         'F1
-        CntFP.mcntFPintF_FUNC(1) = True
+        CntFP.mcntFPintF_FUNC(F終了) = True
         CntFP.mcntFPstrL_NAME(F終了) = ("F1")
         CntFP.mcntFPstrB_NAME(F終了) = ("終了")
         CntFP.mcntFPcolBColor(F終了) = Color.LightCoral
         CntFP.mcntFPcolFColor(F終了) = Color.Black
         'F3
-        CntFP.mcntFPintF_FUNC(3) = True
+        CntFP.mcntFPintF_FUNC(F中止) = True
         CntFP.mcntFPstrL_NAME(F中止) = ("F3")
         CntFP.mcntFPstrB_NAME(F中止) = ("中止")
         CntFP.mcntFPcolBColor(F中止) = Color.LightPink
@@ -105,14 +105,14 @@ Public Class frmMT0402_設定
     End Sub
 #End Region
 
-    Private Sub FrmMT1205_設定_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmMT0402_設定_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode >= Keys.F1 And e.KeyCode <= Keys.F12 Then
             ' F1 to F12 become 1 to 12, for example F3 - F1 + 1 = 3, which matches F中止.
             CntFP.cntFkey_Down_Chk(e.KeyCode - Keys.F1 + 1)
         End If
     End Sub
 
-    Private Sub frmMT0402_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
+    Private Sub frmMT0402_設定_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
 
     End Sub
 
@@ -203,11 +203,11 @@ Public Class frmMT0402_設定
     '使用フラグに「0」がセットされていると[しない]が、「0」以外がセットされていると[する]が表示されます。
     Private Function fnc設定実行() As Boolean
         Dim i As Integer
-        Dim struG As String = ""
+        Dim strMsg As String = ""
         '（確認処理）
-        struG = "この設定に更新してもよろしいですか？　"
+        strMsg = "この設定に更新してもよろしいですか？　"
         ' On "No" nothing is stored, and the caller closes the form with Cancel.
-        If DialogResult.Yes <> MessageBox.Show(struG, "確認", MessageBoxButtons.YesNo, MessageBoxIcon.Question) Then
+        If DialogResult.Yes <> MessageBox.Show(strMsg, "確認", MessageBoxButtons.YesNo, MessageBoxIcon.Question) Then
             Return False
         End If
 
