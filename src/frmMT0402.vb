@@ -398,8 +398,8 @@ Public Class frmMT0402
                 If Not .txtDDate.Enabled Then .txtDDate.Enabled = True
             End With
             '======================================
-            mblnFkeyUse(1) = True
-            mblnFkeyUse(3) = True
+            mblnFkeyUse(F終了) = True
+            mblnFkeyUse(F中止) = True
             mblnFkeyUse(F新規) = True
             mblnFkeyUse(F変更) = True
             mblnFkeyUse(F削除) = True
@@ -452,7 +452,7 @@ Public Class frmMT0402
                 'Ｆキー機能チェック
                 CntFP.cntFkey_Down_Chk(e.KeyCode - Keys.F1 + 1)
             ' Up moves focus backward through the header; the grid handles its own arrow keys.
-            Case 38     'Up
+            Case Keys.Up     'Up
                 '------------------------------------------------
                 ' Pgup, PgDn, up, down処理　
                 '------------------------------------------------
@@ -461,7 +461,7 @@ Public Class frmMT0402
                     SelectNextControl(Me.ActiveControl, False, True, True, True)
                 End If
                 blnFlgUpKey = False
-            Case 40     'down
+            Case Keys.Down     'down
                 ' Down does not leave the slip number field.
                 If Not Me.ActiveControl Is mrsMEISAI AndAlso _
                     Not Me.ActiveControl Is txtDenp Then
@@ -493,7 +493,7 @@ Public Class frmMT0402
             ' For F1, F3 and the staff key, the shared exit check of NnsTextBox is turned off and
             ' mblnChk_Cancel is set. Leaving a field that holds an invalid value then does not
             ' block those keys.
-            Select Case (1 = intI) Or (3 = intI) Or (F担当 = intI)
+            Select Case (F終了 = intI) Or (F中止 = intI) Or (F担当 = intI)
                 Case True
                     NnsTextBox.NnsTextBox.NnsExitCheckSh = False
                     mblnChk_Cancel = True
@@ -745,8 +745,8 @@ Public Class frmMT0402
         Select Case enmMode
             Case 処理Mode.新規
                 '======================================
-                mblnFkeyUse(1) = False
-                mblnFkeyUse(3) = True
+                mblnFkeyUse(F終了) = False
+                mblnFkeyUse(F中止) = True
                 mblnFkeyUse(F新規) = False
                 mblnFkeyUse(F変更) = False
                 mblnFkeyUse(F削除) = False
@@ -757,8 +757,8 @@ Public Class frmMT0402
                 mblnFkeyUse(F設定) = False
             Case 処理Mode.変更, 処理Mode.削除
                 '======================================
-                mblnFkeyUse(1) = False
-                mblnFkeyUse(3) = True
+                mblnFkeyUse(F終了) = False
+                mblnFkeyUse(F中止) = True
                 mblnFkeyUse(F新規) = False
                 mblnFkeyUse(F変更) = False
                 mblnFkeyUse(F削除) = False
@@ -1259,47 +1259,47 @@ Public Class frmMT0402
             .mcntFP_Init()
             .mcntFPintF_FUNC(0) = True
 
-            .mcntFPintF_FUNC(1) = True
-            .mcntFPstrL_NAME(1) = "F1"
-            .mcntFPstrB_NAME(1) = "終了"
-            .mcntFPcolBColor(1) = Color.LightCoral
-            .mcntFPcolFColor(1) = Color.Black
+            .mcntFPintF_FUNC(F終了) = True
+            .mcntFPstrL_NAME(F終了) = "F1"
+            .mcntFPstrB_NAME(F終了) = "終了"
+            .mcntFPcolBColor(F終了) = Color.LightCoral
+            .mcntFPcolFColor(F終了) = Color.Black
             '------------------------------------
-            .mcntFPintF_FUNC(3) = False
-            .mcntFPstrL_NAME(3) = "F3"
-            .mcntFPstrB_NAME(3) = "中止"
-            .mcntFPcolBColor(3) = Color.LightPink
-            .mcntFPcolFColor(3) = Color.Red
+            .mcntFPintF_FUNC(F中止) = False
+            .mcntFPstrL_NAME(F中止) = "F3"
+            .mcntFPstrB_NAME(F中止) = "中止"
+            .mcntFPcolBColor(F中止) = Color.LightPink
+            .mcntFPcolFColor(F中止) = Color.Red
             '------------------------------------
-            .mcntFPintF_FUNC(5) = False
-            .mcntFPstrL_NAME(5) = "F5"
-            .mcntFPstrB_NAME(5) = ""
-            .mcntFPcolBColor(5) = gcolBフリー
-            .mcntFPcolFColor(5) = gcolFフリー
+            .mcntFPintF_FUNC(Fフリー) = False
+            .mcntFPstrL_NAME(Fフリー) = "F5"
+            .mcntFPstrB_NAME(Fフリー) = ""
+            .mcntFPcolBColor(Fフリー) = gcolBフリー
+            .mcntFPcolFColor(Fフリー) = gcolFフリー
             '------------------------------------
-            .mcntFPintF_FUNC(6) = False
-            .mcntFPstrL_NAME(6) = "F6"
-            .mcntFPstrB_NAME(6) = "新規"
-            .mcntFPcolBColor(6) = gcolB新規
-            .mcntFPcolFColor(6) = gcolF新規
+            .mcntFPintF_FUNC(F新規) = False
+            .mcntFPstrL_NAME(F新規) = "F6"
+            .mcntFPstrB_NAME(F新規) = "新規"
+            .mcntFPcolBColor(F新規) = gcolB新規
+            .mcntFPcolFColor(F新規) = gcolF新規
             '------------------------------------
-            .mcntFPintF_FUNC(7) = False
-            .mcntFPstrL_NAME(7) = "F7"
-            .mcntFPstrB_NAME(7) = "変更"
-            .mcntFPcolBColor(7) = gcolB変更
-            .mcntFPcolFColor(7) = gcolF変更
+            .mcntFPintF_FUNC(F変更) = False
+            .mcntFPstrL_NAME(F変更) = "F7"
+            .mcntFPstrB_NAME(F変更) = "変更"
+            .mcntFPcolBColor(F変更) = gcolB変更
+            .mcntFPcolFColor(F変更) = gcolF変更
             '------------------------------------
-            .mcntFPintF_FUNC(8) = False
-            .mcntFPstrL_NAME(8) = "F8"
-            .mcntFPstrB_NAME(8) = "削除"
-            .mcntFPcolBColor(8) = gcolB削除
-            .mcntFPcolFColor(8) = gcolF削除
+            .mcntFPintF_FUNC(F削除) = False
+            .mcntFPstrL_NAME(F削除) = "F8"
+            .mcntFPstrB_NAME(F削除) = "削除"
+            .mcntFPcolBColor(F削除) = gcolB削除
+            .mcntFPcolFColor(F削除) = gcolF削除
             '------------------------------------
-            .mcntFPintF_FUNC(9) = False
-            .mcntFPstrL_NAME(9) = "F9"
-            .mcntFPstrB_NAME(9) = "印刷"
-            .mcntFPcolBColor(9) = gcolB印字
-            .mcntFPcolFColor(9) = gcolF印字
+            .mcntFPintF_FUNC(F印刷) = False
+            .mcntFPstrL_NAME(F印刷) = "F9"
+            .mcntFPstrB_NAME(F印刷) = "印刷"
+            .mcntFPcolBColor(F印刷) = gcolB印字
+            .mcntFPcolFColor(F印刷) = gcolF印字
             '------------------------------------
             .mcntFPintF_FUNC(F検索) = False
             .mcntFPstrL_NAME(F検索) = "F11"
