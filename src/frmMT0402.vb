@@ -780,7 +780,7 @@ Public Class frmMT0402
         Dim strMSG As String
         Dim blnRet As Boolean
         Dim lngTANTO As Long
-        Const linx As Integer = -14
+        Const intMaster As Integer = -14
         '
         mblnERR_On = True
         If Not mblnChk_Cancel Then
@@ -813,7 +813,7 @@ Public Class frmMT0402
                             mblnERR_On = True
                             ' On a wrong password the staff lookup opens again. A choice there
                             ' re-enters this routine through fnc検索ByMasterGet.
-                            fnc検索ByMasterGet(linx, Nothing)
+                            fnc検索ByMasterGet(intMaster, Nothing)
                         End If
 
                     End If
@@ -822,7 +822,7 @@ Public Class frmMT0402
             Else
                 CntHP.mcntHP_NAME(9) = mXml画面定義.XmlTANTO & "未登録"
                 mblnERR_On = True
-                fnc検索ByMasterGet(linx, Nothing)
+                fnc検索ByMasterGet(intMaster, Nothing)
             End If
         End If
         CntHP.mcntHP_Disp()                       '担当者名すなわちHeadPanel　再表示
@@ -997,8 +997,8 @@ Public Class frmMT0402
     Private Function fncPrint(ByVal strSQL As String) As Boolean
         ' Returns True only when rows were found and the preview was closed with Yes. No rows
         ' shows a message and returns False. A negative count returns False with no message.
-        Dim lngRec As Integer = -1
-        Dim rpt商品券受領書 As rptMT0402
+        Dim intRec As Integer = -1
+        Dim rpt振替伝票 As rptMT0402
         Dim strMSG As String = ""
 
         Me.Cursor = Cursors.WaitCursor
@@ -1012,26 +1012,26 @@ Public Class frmMT0402
             gdtbPrint = New DataTable
         End If
 
-        lngRec = gobjIDOTZ.FncSQL_DataTable_EXEC(strSQL, gdtbPrint)
+        intRec = gobjIDOTZ.FncSQL_DataTable_EXEC(strSQL, gdtbPrint)
 
-        If lngRec = 0 Then
+        If intRec = 0 Then
             strMSG = "印刷する伝票はありません。"
             MessageBox.Show(strMSG, "確認", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Return False
-        ElseIf lngRec < 0 Then
+        ElseIf intRec < 0 Then
             Return False
         End If
 
         CntFP.mcntFPintPbar(1) = 30
         Me.CntFP.cntsubFP_Disp(Fフリー)
 
-        rpt商品券受領書 = New rptMT0402
-        rpt商品券受領書.DataSource = gdtbPrint
+        rpt振替伝票 = New rptMT0402
+        rpt振替伝票.DataSource = gdtbPrint
         ' The orientation is set before Run so the pages are laid out in landscape.
-        rpt商品券受領書.Document.Printer.Landscape = True
+        rpt振替伝票.Document.Printer.Landscape = True
 
-        Call rpt商品券受領書.Run()
-        frmViewMT0402.Viewer1.Document = rpt商品券受領書.Document
+        Call rpt振替伝票.Run()
+        frmViewMT0402.Viewer1.Document = rpt振替伝票.Document
 
         CntFP.mcntFPintPbar(1) = 100
         Me.CntFP.cntsubFP_Disp(Fフリー)
@@ -1371,12 +1371,12 @@ Public Class frmMT0402
             ' With cost display off, the cost cell cannot be entered and its captions are blanked.
             ' The template must be read, changed and assigned back for the change to take effect.
             If gintIni下代表示 = 0 Then
-                Dim impstr As Template
-                impstr = Me.mrsMEISAI.Template
-                impstr.Cells(3, 1).CanActivate = False
-                impstr.Cells(3, 1).Text = ""
-                impstr.Cells(4, 1).Text = ""
-                Me.mrsMEISAI.Template = impstr
+                Dim objTemplate As Template
+                objTemplate = Me.mrsMEISAI.Template
+                objTemplate.Cells(3, 1).CanActivate = False
+                objTemplate.Cells(3, 1).Text = ""
+                objTemplate.Cells(4, 1).Text = ""
+                Me.mrsMEISAI.Template = objTemplate
                 .ColumnHeaders(3, 1).Value = ""
                 .ColumnHeaders(4, 1).Value = ""
                 lblDKEI.Visible = False
@@ -2131,19 +2131,19 @@ Public Class frmMT0402
         ' 同じ列　明細入力後　下げに行く時　その状態を保持　同一伝票セット
         '================================================================================
         Dim intRow As Integer
-        Dim blnChnage As Boolean
+        Dim bln矢印key As Boolean
 
         intRow = mrsMEISAI.ActiveMRowIndex
-        blnChnage = False
+        bln矢印key = False
         '  e.MoveStatusの種類
         'MoveStatus.Empty , Modified, MoveEnter, MoveUp, MoveDown, MoveLeft, MoveRight, 
         'MoveTab, MovePrevPage, MoveNextPage, MoveHome, MoveEnd, MoveCtrlHome, MoveCtrlEnd,
         'MoveDefinedCell, MoveRowEditing
         If e.MoveStatus <> MoveStatus.Modified Then
-            blnChnage = True
+            bln矢印key = True
         End If
         '
-        If fncCheckSet_MrsValue(sender, blnChnage) Then
+        If fncCheckSet_MrsValue(sender, bln矢印key) Then
             ' After each accepted cell the row is rewritten from gudtMeisai so it shows the stored
             ' and derived values. The footer totals are then recalculated.
             subDisp_MeisaiArray(intRow)
@@ -2159,15 +2159,15 @@ Public Class frmMT0402
     ''' or destination code is above 0, so the user can leave from the blank input row.
     ''' </summary>
     Private Sub mrsMEISAI_Validated(sender As Object, e As System.EventArgs) Handles mrsMEISAI.Validated
-        Dim blnChnage As Boolean
+        Dim bln矢印key As Boolean
         Dim intRow As Integer
 
         intRow = mrsMEISAI.ActiveMRowIndex
         If intRow < 0 Then Exit Sub
-        blnChnage = True
+        bln矢印key = True
         If 0 < CInt(Me.mrsMEISAI(intRow, "BUMON").Value) OrElse _
            0 < CInt(Me.mrsMEISAI(intRow, "ABUMON").Value) Then
-            If fncCheckSet_MrsValue(sender, blnChnage) Then
+            If fncCheckSet_MrsValue(sender, bln矢印key) Then
                 subDisp_MeisaiArray(intRow)
                 subTotal_Mrs()
             Else
