@@ -206,8 +206,7 @@ Public Class frmMT0402
         subSet_MrsPropaty()
 
         mblnModeASP = False
-        Dim v1 As FileVersionInfo = FileVersionInfo.GetVersionInfo(gstrAPL_PATH & "\clsCommDB.dll")
-        If Val(v1.ProductVersion.Replace(".", "")) >= 2050 Then
+        If Val(FileVersionInfo.GetVersionInfo(gstrAPL_PATH & "\clsCommDB.dll").ProductVersion.Replace(".", "")) >= 2050 Then
             If gobjCommDB.gintSYS_TYPE = 1 Then
                 mblnModeASP = True
             End If
@@ -983,7 +982,7 @@ Public Class frmMT0402
         str1Line = str1Line & "," & Format(udt項目Data.intTabStop, "0000")
         str1Line = str1Line & "," & Format(udt項目Data.intFocus, "00000")
         ' The new value is right-aligned in eight characters, and the reader trims it.
-        str1Line = str1Line & "," & CStr(udt項目Data.strNewSet).PadLeft(8)      'データ前半固定長のため
+        str1Line = str1Line & "," & udt項目Data.strNewSet.PadLeft(8)      'データ前半固定長のため
         str1Line = str1Line & "," & udt項目Data.strMemo1
         str1Line = str1Line & "," & udt項目Data.strMemo2
         fncMake1Line = str1Line
@@ -1537,8 +1536,6 @@ Public Class frmMT0402
 
     End Sub
     Private Sub txtDenp_KeyDown(sender As Object, e As KeyEventArgs) Handles txtDenp.KeyDown
-        '==========================================
-        Dim strMessage As String = ""
         '==========================================
         If e.KeyCode = Keys.Enter Then
             Select Case genmMode
@@ -2186,14 +2183,10 @@ Public Class frmMT0402
     Private Function fncCheckSet_MrsValue(ByVal sender As Object, ByVal bln矢印key As Boolean) As Boolean
         '-------------------------------------------------------------------
         Dim strMessage As String
-        Dim decDKIN, decUKIN As Decimal
         Dim intMRow As Integer      'CELL位置
-        Dim intI As Integer
         '-------------------------------------------------------------------
-        decDKIN = 0
         '
         intMRow = mrsMEISAI.ActiveMRowIndex
-        intI = 0
         strMessage = ""
 
         ' Row indexes start at 0, so index 100 is the 101st row. That row's content is wiped and
@@ -2617,8 +2610,6 @@ Public Class frmMT0402
     End Function
     '*********************************************
     Private Sub sub表示_1伝票()
-
-        Dim strMessage As String = ""
 
         '-------------------------------------------
         gintReadMax = gobjIDOTZ.mintM_Raed_Max
