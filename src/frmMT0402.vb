@@ -50,11 +50,11 @@ Public Class frmMT0402
     '----------------------------
     ' XML Data Class (serialize)
     '----------------------------
+    ''' <summary>
+    ''' Layout and names that XmlSerializer reads from and writes to the INI XML. Xml伝票印刷 to
+    ''' Xml伝票番号 each hold one line in fncMake1Line format.
+    ''' </summary>
     Public Structure XmlData
-        ''' <summary>
-        ''' Layout and names that XmlSerializer reads from and writes to the INI XML. Xml伝票印刷 to
-        ''' Xml伝票番号 each hold one line in fncMake1Line format.
-        ''' </summary>
         Public Xml名称 As String
         Public XmlTitle As String
         Public XmlMyPrinter As String
@@ -68,10 +68,10 @@ Public Class frmMT0402
         '----------------------------------
         ' Print Only
         '----------------------------------
-        Public XmlTENPO As String
         ''' <summary>
         ''' When these are absent from the file, subCheckMasterName sets them to default words.
         ''' </summary>
+        Public XmlTENPO As String
         Public XmlBUMON As String
         Public XmlSIIRE As String
         Public XmlSYOHN As String
