@@ -254,8 +254,8 @@ Public Class MultiRowSheet
     ' First or last tab stop of the current multi-row (multi-row 0 when there is none).
     Private Function fncRowEndTarget(blnFirst As Boolean) As Integer
         Dim intMRow As Integer = Math.Max(mintCurMRow, 0)
-        For intStep As Integer = 0 To mlstCells.Count - 1
-            Dim intIdx As Integer = If(blnFirst, intStep, mlstCells.Count - 1 - intStep)
+        For intOffset As Integer = 0 To mlstCells.Count - 1
+            Dim intIdx As Integer = If(blnFirst, intOffset, mlstCells.Count - 1 - intOffset)
             If intMRow < MaxMRows AndAlso fncCanStop(intIdx, True) Then Return fncPos(intMRow, intIdx)
         Next
         Return -1
@@ -410,7 +410,7 @@ Public Class MultiRowSheet
         Dim strText As String = ""
         Dim enmAlign As StringAlignment = StringAlignment.Center
         Dim colFore As Color = ForeColor
-        Dim blnCur As Boolean = False
+        Dim blnHighlight As Boolean = False
         If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then
             objG.FillRectangle(SystemBrushes.Control, rctCell)
             If e.RowIndex >= 0 AndAlso intMRow < mlstRowCaps.Count Then strText = mlstRowCaps(intMRow)(intSub)
@@ -424,8 +424,8 @@ Public Class MultiRowSheet
             Dim intIdx As Integer = mobjTpl.fncIndexAt(e.ColumnIndex, intSub)
             Dim blnIsCur As Boolean = intIdx >= 0 AndAlso intMRow = mintCurMRow AndAlso intIdx = mintCurIdx
             Dim colPattern() As Color = If(MRowColorPattern, {Color.White})
-            blnCur = blnIsCur AndAlso (Focused OrElse KeepHighlighted)
-            Using objBrush As New SolidBrush(If(blnCur, Color.FromArgb(255, 255, 170), colPattern(If(AlternateMRowColor, intMRow Mod colPattern.Length, 0))))
+            blnHighlight = blnIsCur AndAlso (Focused OrElse KeepHighlighted)
+            Using objBrush As New SolidBrush(If(blnHighlight, Color.FromArgb(255, 255, 170), colPattern(If(AlternateMRowColor, intMRow Mod colPattern.Length, 0))))
                 objG.FillRectangle(objBrush, rctCell)
             End Using
             If intIdx >= 0 AndAlso intMRow < mlstValues.Count Then
@@ -437,7 +437,7 @@ Public Class MultiRowSheet
                 Else
                     strText = If(blnIsCur, mstrEdit, fncText(mlstCells(intIdx), objValue))
                     enmAlign = If(strType.StartsWith("num"), StringAlignment.Far, StringAlignment.Near)
-                    If blnCur AndAlso Focused AndAlso mblnSelAll AndAlso strText <> "" AndAlso EditType = EditType.MREdit Then
+                    If blnHighlight AndAlso Focused AndAlso mblnSelAll AndAlso strText <> "" AndAlso EditType = EditType.MREdit Then
                         objG.FillRectangle(SystemBrushes.Highlight, rctCell.X + 2, rctCell.Y + 3, rctCell.Width - 6, rctCell.Height - 6)
                         colFore = SystemColors.HighlightText
                     End If
@@ -447,7 +447,7 @@ Public Class MultiRowSheet
         subDrawText(objG, If(strText, ""), New Rectangle(rctCell.X + 3, rctCell.Y, rctCell.Width - 7, rctCell.Height), enmAlign, colFore)
         objG.DrawLine(SystemPens.ControlDark, rctCell.Right - 1, rctCell.Y, rctCell.Right - 1, rctCell.Bottom - 1)
         objG.DrawLine(If(intSub = intR - 1, SystemPens.ControlDarkDark, SystemPens.ControlLight), rctCell.X, rctCell.Bottom - 1, rctCell.Right - 1, rctCell.Bottom - 1)
-        If blnCur Then objG.DrawRectangle(Pens.Black, rctCell.X, rctCell.Y, rctCell.Width - 2, rctCell.Height - 2)
+        If blnHighlight Then objG.DrawRectangle(Pens.Black, rctCell.X, rctCell.Y, rctCell.Width - 2, rctCell.Height - 2)
     End Sub
 
     Private Sub subDrawText(objG As Graphics, strText As String, rctText As Rectangle, enmAlign As StringAlignment, colFore As Color)
