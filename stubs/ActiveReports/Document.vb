@@ -6,7 +6,6 @@ Namespace Document
     '---- Printer: the settings the report is laid out for
     Public Class Printer
         Public Property Landscape As Boolean   ' paper sideways (set before Run)
-        Public Property PrinterName As String = ""   ' kept; the stand-in always writes to PRINT
     End Class
 
     '---- Document: the pages as 100 dpi images (A4 landscape: 1169 x 827 pixels)
